@@ -1,0 +1,6 @@
+''' <summary>
+''' No behaviour here; size and title are set in the designer.
+''' </summary>
+Public Class Form1
+
+End Class
