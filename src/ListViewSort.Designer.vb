@@ -22,7 +22,7 @@ Partial Class ListViewSort
     Private components As System.ComponentModel.IContainer
 
     Private Sub InitializeComponent()
-        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(ListViewTest))
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(ListViewSort))
 
         Me.images = New System.Windows.Forms.ImageList(Me.components)
         '

@@ -165,7 +165,7 @@ Public Class Options
       key.SetValue("Column" & i, Options.Columns(i))
     Next
     For i = 0 To Options.ColumnsVisible.Length - 1
-      key.SetValue("AltColumn" & i, Options.ColumnsVisible(i))
+      key.SetValue("AltColumn" & i & "Visible", Options.ColumnsVisible(i))
     Next
     key.SetValue("Custom", Options.Custom)
   End Sub

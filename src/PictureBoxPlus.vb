@@ -20,7 +20,7 @@ Public Class PictureBoxPlus
         Me.ContextMenuStrip = Me.cntMenu
 
         'add "image my-array" - menu
-        setMenu(GetType(vCardDAL.vItemARTTYPE), vItem.props, True, False)
+        setMenu(GetType(vCardDAL.PhotoTypes), vItem.props, True, False)
 
         ' Runs after setMenu so the separator and size line come last in the menu.
         MenuItemImgSize()

@@ -5,7 +5,7 @@ Partial Class TextBoxPlusWithProps
 
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(MainFrm))
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frmMain))
         Me.ImgList = New System.Windows.Forms.ImageList(Me.components)
         '
         'ImgList

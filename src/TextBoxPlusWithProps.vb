@@ -18,6 +18,18 @@ Public Class TextBoxPlusWithProps
     Friend WithEvents mnuMoveUp As ToolStripMenuItem
     Friend WithEvents mnuMoveDown As ToolStripMenuItem
     Friend WithEvents mnuCUSTOM As ToolStripMenuItem
+
+    Friend Function GetEraseItem() As ToolStripMenuItem
+        Return mnuErase
+    End Function
+
+    Friend Function GetMoveDownItem() As ToolStripMenuItem
+        Return mnuMoveDown
+    End Function
+
+    Friend Function GetMoveUpItem() As ToolStripMenuItem
+        Return mnuMoveUp
+    End Function
 #End Region
 
 #Region "Variables"
@@ -110,17 +122,17 @@ Public Class TextBoxPlusWithProps
                     AddSubTypeItems(GetType(vCardOrganizer.vCardDAL.EmailSubTypes), vItem.props, vItem.propsReadOnly, True)
                 Case vCardOrganizer.vCardDAL.Types.KEY
                     cntMenu.Items.Add(mnuSpacer2)
-                    AddSubTypeItems(GetType(vCardOrganizer.vCardDAL.KeySubTypes), vItem.props, vItem.propsReadOnly, True)
+                    AddSubTypeItems(GetType(vCardOrganizer.vCardDAL.KeyTypes), vItem.props, vItem.propsReadOnly, True)
                 Case vCardOrganizer.vCardDAL.Types.URL
                     AddGoTo(5)
                 Case vCardOrganizer.vCardDAL.Types.SOUND
                     AddGoTo(5)
                     cntMenu.Items.Add(mnuSpacer2)
-                    AddSubTypeItems(GetType(vCardOrganizer.vCardDAL.SoundSubTypes), vItem.props, vItem.propsReadOnly, True)
+                    AddSubTypeItems(GetType(vCardOrganizer.vCardDAL.SoundTypes), vItem.props, vItem.propsReadOnly, True)
                 Case vCardOrganizer.vCardDAL.Types.PHOTO
                     AddGoTo(5)
                     cntMenu.Items.Add(mnuSpacer2)
-                    AddSubTypeItems(GetType(vCardOrganizer.vCardDAL.PhotoSubTypes), vItem.props, vItem.propsReadOnly, True)
+                    AddSubTypeItems(GetType(vCardOrganizer.vCardDAL.PhotoTypes), vItem.props, vItem.propsReadOnly, True)
             End Select
         End If
 
@@ -129,7 +141,7 @@ Public Class TextBoxPlusWithProps
         If Options.ShowUnknownParameters Then
             ' Props entries that are strings rather than enum values are parameters no enum group
             ' covers. Each one is shown as a label with its own erase menu.
-            For Each Str In vItem.props
+            For Each Str As Object In vItem.props
                 If TypeOf Str Is String Then AddString(CType(Str, String))
             Next
 
@@ -216,7 +228,7 @@ Public Class TextBoxPlusWithProps
                         MyvItem.props.Add([Enum].Parse(EnumT, Str))
                         Call Setprop(mnuI, Not mnuI.Checked, EnumT, MyvItem.props, Str)
                     End If
-                    If Tag IsNot Nothing Then MyvItem.setvalue(Text, vItem.vItemValueIndex)
+                    If Tag IsNot Nothing Then MyvItem.setvalue(Text, vItemValueIndex)
                     ' Tag holds the props value only while the item is checked, so an unchecked
                     ' item never points at a value that has left props.
                     If Not mnuI.Checked Then mnuI.Tag = Nothing
@@ -354,7 +366,7 @@ Public Class TextBoxPlusWithProps
                         MyGotoIco(i) = Nothing
                         OnParentChanged(New EventArgs)
                         MyvItem.props.Remove(DelString)
-                        If Tag IsNot Nothing Then MyvItem.setvalue(Text, vItem.vItemValueIndex)
+                        If Tag IsNot Nothing Then MyvItem.setvalue(Text, vItemValueIndex)
                         RaiseChangedByUserEvent()
                         Exit Sub
                     End If
@@ -376,7 +388,7 @@ Public Class TextBoxPlusWithProps
                 Dim mystr As String = "X-" & str
                 MyvItem.props.Add(mystr)
                 AddString(mystr)
-                MyvItem.setvalue(Text, vItem.vItemValueIndex)
+                MyvItem.setvalue(Text, vItemValueIndex)
                 RaiseChangedByUserEvent()
             End If
         End If

@@ -94,7 +94,7 @@ Public Class frmAddFormattedName
                     Dim NewN As vCardOrganizer.vCardDAL.vItem = ContactStream(i).vCardCollection(c).Getitem(vCardOrganizer.vCardDAL.Types.N)
 
                     ' Contacts without N, or whose N is not utf8, are skipped and keep their FN.
-                    If NewN IsNot Nothing AndAlso NewN.charset = vCardOrganizer.vCardDAL.CharSets.utf8 Then
+                    If NewN IsNot Nothing AndAlso NewN.charset = vCardOrganizer.vCardDAL.CharSet.UTF8 Then
 
                         ' Indexes match the lstFormat items in order; any other index, such as -1
                         ' with nothing selected, leaves NewFN empty.

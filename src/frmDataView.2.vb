@@ -14,6 +14,7 @@ Partial Public Class frmDataView
         ' CreateFields, so no print document exists while the fields are being laid out.
         SetPrintDocument(Nothing)
         InitializeComponent()
+        _isInitialized = True
 
         Me.Size = New Size(Options.VcardWindowWidth, Options.VcardWindowHeight)
         Me.vCardStream = vCardStream
@@ -62,5 +63,21 @@ Partial Public Class frmDataView
         lblField.Tag = item
         AddHandler lblField.LinkClicked, AddressOf HandleLinkClicked
         pnlClient.Controls.Add(lblField)
+    End Sub
+
+    Friend Function GetSaveFileDialog() As SaveFileDialog
+        Return savFileDialog
+    End Function
+
+    Friend Sub SetSaveFileDialog(ByVal value As SaveFileDialog)
+        savFileDialog = value
+    End Sub
+
+    Friend Function GetPrintDocument() As PrintDocument
+        Return myDoc
+    End Function
+
+    Friend Sub SetPrintDocument(ByVal value As PrintDocument)
+        myDoc = value
     End Sub
 End Class

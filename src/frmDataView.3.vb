@@ -183,7 +183,7 @@ Partial Public Class frmDataView
 
             Select Case vItem.type
                 ' Unknown items get no field at all.
-                Case vCardDAL.Types.UNKNOWN
+                Case vCardDAL.Types.UNKNOW
 
                 ' REV and VERSION are shown in the status bar instead of as fields, and do not
                 ' advance top.

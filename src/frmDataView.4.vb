@@ -217,7 +217,7 @@ Partial Public Class frmDataView
         Return True
     End Function
 
-    Private Sub FormClosingHandler(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub FormClosingHandler(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.FormClosing
         FormToolStrip.Select()
 
         If _isDirty Then
@@ -406,7 +406,7 @@ Partial Public Class frmDataView
     End Sub
 
     Private Sub PrintPreviewClick(sender As Object, e As EventArgs) Handles mnuPrint.Click
-        Print()
+        PrintCards()
     End Sub
 
     Private Sub CutClick(sender As Object, e As EventArgs) Handles mnuCut.Click

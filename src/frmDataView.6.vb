@@ -7,7 +7,7 @@ Partial Public Class frmDataView
 
 #Region "Printing Code"
 
-    Private Sub PrintPage(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
+    Private Sub PrintPage(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs) Handles myDoc.PrintPage
         Dim startX As Integer = ev.MarginBounds.Left
         Dim startY As Integer = ev.MarginBounds.Top
         Dim myFont As Font = Font

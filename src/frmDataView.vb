@@ -65,6 +65,9 @@ Partial Public Class frmDataView
   Public Event UpdateItem As UpdateItemEventHandler
   Public Event StartSaving As StartSavingEventHandler
   Public Event EndSaving As EndSavingEventHandler
+  Public Delegate Sub UpdateItemEventHandler(ByVal item As vCardDAL.vCardStream)
+  Public Delegate Sub StartSavingEventHandler()
+  Public Delegate Sub EndSavingEventHandler()
 
   Private _entryItemIndex As Integer
   Private _printCardIndex As Integer

@@ -23,8 +23,6 @@ Partial Public Class frmFindDuplicates2
 
 #Region "Cache"
 
-    Private Delegate Sub LockListViewCallback()
-    Private Delegate Sub UnLockListViewCallback()
 
     Private Sub LockListView()
         If Me.InvokeRequired = True Then
@@ -263,9 +261,6 @@ Partial Public Class frmFindDuplicates2
         Me.AddListViewItem(itm)
     End Sub
 
-    Private Delegate Sub AddItemCallBack(ByVal a As myListViewItem)
-    Private Delegate Function GetFirstItemCallback(ByVal i As Integer) As myListViewItem
-    Private Delegate Sub EnableDisableControlsCallback(ByVal a As Boolean)
     Private Sub AddListViewItem(ByVal a As myListViewItem)
         If Me.InvokeRequired Then
             ' Create a delegate
@@ -422,3 +417,10 @@ Partial Public Class frmFindDuplicates2
     End Sub
 
 End Class
+
+' Shared with frmFindDuplicates, which marshals the same calls to its own list view.
+Friend Delegate Sub LockListViewCallback()
+Friend Delegate Sub UnLockListViewCallback()
+Friend Delegate Sub AddItemCallBack(ByVal a As myListViewItem)
+Friend Delegate Function GetFirstItemCallback(ByVal i As Integer) As myListViewItem
+Friend Delegate Sub EnableDisableControlsCallback(ByVal a As Boolean)

@@ -27,7 +27,7 @@ Partial Public Class frmMain
 
 #Region "Edit Menu"
     Private Sub OnRefreshClick(sender As Object, e As EventArgs) Handles FindAVCardToolStripMenuItem.Click
-        FindAVCard()
+        ShowFindDialog()
     End Sub
 
     Private Sub OnFindDuplicatesClick(sender As Object, e As EventArgs) Handles FindDuplicatesToolStripMenuItem.Click
@@ -84,7 +84,7 @@ Partial Public Class frmMain
         If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' The chosen folder is handed to a new instance after the switch; this instance keeps
             ' running.
-            System.Diagnostics.Process.Start(Application.ExecutablePath, frmStartup.NORESTORE_SWITCH & " " & dlg.SelectedPath)
+            System.Diagnostics.Process.Start(Application.ExecutablePath, """" & dlg.SelectedPath & """")
         End If
     End Sub
 
@@ -111,8 +111,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub OnOptionsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SettingsToolStripMenuItem.Click
-        frmOpt.ShowDialog()
-        If frmOpt.RestartRequired Then
+        _settingsForm.ShowDialog()
+        If _settingsForm.RestartRequired Then
             If MessageBox(LoadResString(118), Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
                 ' Options are saved first so the restarted instance starts with the new settings.
                 Options.SaveOptions(Me)

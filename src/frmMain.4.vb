@@ -6,6 +6,10 @@ Partial Public Class frmMain
     Inherits Form
 
     Private frmSettings As frmSettings
+    Private Delegate Sub SplitSelectedItemsCallback()
+    Private Delegate Sub LockListViewCallback()
+    Private Delegate Sub SetTextCallback()
+    Private Delegate Sub SetStatusBarCallback(ByVal Text As String)
 
     Private Sub SplitSelectedItems()
 
@@ -17,7 +21,7 @@ Partial Public Class frmMain
         Else
             Dim AskOnceToSplit As Boolean = False
             Dim item As vCardDAL.vCardStream
-            SetStatusText(ResourceString(My.Resources.StringLiterals.frmMain_SplittingFiles))
+            SetStatusText(My.Resources.StringLiterals.frmMain_SplittingFiles)
 
             While (lvwView.SelectedItems.Count <> 0)
                 item = CType(lvwView.SelectedItems(0).Tag, vCardDAL.vCardStream)
@@ -44,7 +48,7 @@ Partial Public Class frmMain
                         End If
 
                         If (FileName = "") Then
-                            FileName = Path.GetFileNameWithoutExtension(item.FileInfo.FullName) & " - " & CStr(vCardIndex) & ".vcf"
+                            FileName = Path.GetFileNameWithoutExtension(item.FileInfo.FullName) & " - " & CStr(vCardIndex)
                         End If
 
                         ' Removes path separators, pipe, asterisk, quote and several control
@@ -176,23 +180,23 @@ Partial Public Class frmMain
 
     Private Sub ToggleSkypeCalls(sender As Object, e As EventArgs) Handles mnuSkype.Click
         mnuSkype.Checked = Not mnuSkype.Checked
-        SkypeCalls = mnuSkype.Checked
+        Options.SkypeCalls = mnuSkype.Checked
     End Sub
 
 
     Private Sub ToggleImagePreview(sender As Object, e As EventArgs) Handles mnuImagePreview.Click
         mnuImagePreview.Checked = Not mnuImagePreview.Checked
-        ImagePreview = mnuImagePreview.Checked
+        Options.ImagePreview = mnuImagePreview.Checked
         ' The zoom is taken from whichever zoom item is checked. If neither is checked, the
         ' previous zoom is kept.
         If zoom50.Checked Then
-            ImagePreviewZoom = 0.5
+            Options.ImagePreviewZoom = 0.5
         End If
         If zoom100.Checked Then
-            ImagePreviewZoom = 1
+            Options.ImagePreviewZoom = 1
         End If
 
-        If ImagePreview Then
+        If Options.ImagePreview Then
             frmImagePreview.Show()
             ' Shows the preview straight away for the current selection instead of waiting for the
             ' next selection change.
@@ -207,18 +211,18 @@ Partial Public Class frmMain
 
     Private Sub TogglePreviewOnTop(sender As Object, e As EventArgs) Handles mnuPreviewOnTop.Click
         mnuPreviewOnTop.Checked = Not mnuPreviewOnTop.Checked
-        ImagePreviewTopMost = mnuPreviewOnTop.Checked
-        frmImagePreview.TopMost = ImagePreviewTopMost
+        Options.ImagePreviewTopMost = mnuPreviewOnTop.Checked
+        frmImagePreview.TopMost = Options.ImagePreviewTopMost
     End Sub
 
     Private Sub ToggleDirections(sender As Object, e As EventArgs) Handles mnuDirections.Click
         mnuDirections.Checked = Not mnuDirections.Checked
-        GetDirections = mnuDirections.Checked
+        Options.GetDirections = mnuDirections.Checked
     End Sub
 
     Private Sub ToggleUpdateRev(sender As Object, e As EventArgs) Handles mnuUpdateREV.Click
         mnuUpdateREV.Checked = Not mnuUpdateREV.Checked
-        UpdateREV = mnuUpdateREV.Checked
+        Options.UpdateREV = mnuUpdateREV.Checked
     End Sub
 
 #End Region
@@ -292,7 +296,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub MainFormClosing(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub MainFormClosing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.FormClosing
         ' Closing is refused while any child form is open. The first one is restored and brought
         ' forward so the user can finish with it.
         If (ChildForms.Count > 0) Then
@@ -308,14 +312,14 @@ Partial Public Class frmMain
             End If
         Else
             ' Saving current window props to disc.
-            SetWindowProps(Me)
-            SetImagePreviewProps(frmImagePreview)
-            SaveOptions(Me)
+            Options.SetWindowProps(Me)
+            Options.SetImagePreviewProps(frmImagePreview)
+            Options.SaveOptions(Me)
 
             _loadThread = Nothing
             _backgroundThread = Nothing
 
-            frmSettings.Close()
+            _settingsForm.Close()
             frmFind.Close()
             frmFindDuplicates.Close()
             GetFindDuplicatesPlusForm().Close()
@@ -326,7 +330,7 @@ Partial Public Class frmMain
 
 #Region " Main procedures "
 
-    Private Sub MainFormLoad(sender As Object, e As EventArgs)
+    Private Sub MainFormLoad(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
 
 
@@ -349,25 +353,25 @@ Partial Public Class frmMain
             lvwView.HideColumn(lvwView.Columns(3), True)
 
             ' Reading window props form disc.
-            GetWindowProps(Me)
-            GetImagePreviewProps(frmImagePreview)
+            Options.GetWindowProps(Me)
+            Options.GetImagePreviewProps(frmImagePreview)
 
             ' Verifying workFolder.
-            If Not workFolder.Exists Then
-                workFolder.Create()
+            If Not Options.workFolder.Exists Then
+                Options.workFolder.Create()
                 For Each TemplateFileInfo As FileInfo In New DirectoryInfo(System.IO.Path.Combine(Application.StartupPath, "01 vCardOrganizer_a_Outlook_visual_para_tus_Tarjetas_de_Contacto")).GetFiles("*.vcf")
-                    If Not System.IO.File.Exists(System.IO.Path.Combine(workFolder.FullName, TemplateFileInfo.Name)) Then
-                        TemplateFileInfo.CopyTo(System.IO.Path.Combine(workFolder.FullName, TemplateFileInfo.Name))
+                    If Not System.IO.File.Exists(System.IO.Path.Combine(Options.workFolder.FullName, TemplateFileInfo.Name)) Then
+                        TemplateFileInfo.CopyTo(System.IO.Path.Combine(Options.workFolder.FullName, TemplateFileInfo.Name))
                     End If
                 Next TemplateFileInfo
-                workFolder.Refresh()
+                Options.workFolder.Refresh()
             End If
 
             ' Verifying newtemplate file.
-            If Not newtemplate.Exists Then
+            If Not Options.newtemplate.Exists Then
                 ' Writes a minimal empty version 3.0 card with a fixed REV, used as the starting
                 ' point for new cards.
-                Dim sw = New StreamWriter(newtemplate.FullName, False, vCardOrganizer.vCardDAL.vCardStream.Encoding)
+                Dim sw = New StreamWriter(Options.newtemplate.FullName, False, vCardOrganizer.vCardDAL.vCardStream.Encoding)
                 sw.WriteLine("BEGIN:VCARD")
                 sw.WriteLine("VERSION:3.0")
                 sw.WriteLine("N;CHARSET=unicode:;;;;")
@@ -376,36 +380,36 @@ Partial Public Class frmMain
                 sw.WriteLine("")
                 sw.WriteLine("Means 1 empty vcard.")
                 sw.Close()
-                newtemplate.Refresh()
+                Options.newtemplate.Refresh()
             End If
 
             If SkypePath <> "" Then
                 mnuSkype.Visible = True
-                mnuSkype.Checked = SkypeCalls
+                mnuSkype.Checked = Options.SkypeCalls
             End If
 
-            mnuDirections.Checked = GetDirections
-            mnuUpdateREV.Checked = UpdateREV
-            mnuImagePreview.Checked = ImagePreview
+            mnuDirections.Checked = Options.GetDirections
+            mnuUpdateREV.Checked = Options.UpdateREV
+            mnuImagePreview.Checked = Options.ImagePreview
 
-            If ImagePreviewZoom = 0.5 Then
+            If Options.ImagePreviewZoom = 0.5 Then
                 zoom50.Checked = True
                 zoom100.Checked = False
             Else
                 zoom50.Checked = False
                 zoom100.Checked = True
             End If
-            mnuPreviewOnTop.Checked = ImagePreviewTopMost
-            frmImagePreview.TopMost = ImagePreviewTopMost
+            mnuPreviewOnTop.Checked = Options.ImagePreviewTopMost
+            frmImagePreview.TopMost = Options.ImagePreviewTopMost
 
-            vItem.UTF8ByDefaultOnVersion3 = UTF8ByDefaultOnVersion3
+            vItem.UTF8ByDefaultOnVersion3 = Options.UTF8ByDefaultOnVersion3
 
             GetSmallImageList().Images.Add(SystemIcons.Error)
             GetLargeImageList().Images.Add(SystemIcons.Error)
 
             ' The watcher gets its path here, but RefreshData turns raising events on only after
             ' the first full load.
-            GetFileWatcher().Path = workFolder.FullName
+            GetFileWatcher().Path = Options.workFolder.FullName
 
             RefreshData()
         Catch ex As Exception
@@ -415,7 +419,7 @@ Partial Public Class frmMain
     End Sub
 
     ' Watchers.
-    Private Sub WorkFolderChanged(sender As Object, e As FileSystemEventArgs)
+    Private Sub WorkFolderChanged(sender As Object, e As FileSystemEventArgs) Handles fleSysWatcher.Changed, fleSysWatcher.Created, fleSysWatcher.Deleted
         ' Waits until the file length stays the same for 500 ms, so a file still being written is
         ' not read half-done. If the file disappears or cannot be read, the event is dropped.
         If (e.ChangeType <> WatcherChangeTypes.Deleted) Then
@@ -441,7 +445,7 @@ Partial Public Class frmMain
         If e.ChangeType = WatcherChangeTypes.Created Or e.ChangeType = WatcherChangeTypes.Changed Then
             ' Re-scans with the current filter, so a file that does not match the filter text is
             ' not added. Paths are compared upper-cased, so case is ignored.
-            For Each infoLoop As FileInfo In workFolder.GetFiles(Filter)
+            For Each infoLoop As FileInfo In Options.workFolder.GetFiles(Filter)
                 If infoLoop.FullName.ToUpper = e.FullPath.ToUpper Then
                     Dim newItem As New vCardDAL.vCardStream(infoLoop.FullName)
                     lvwView.AddItem(newItem)
@@ -451,7 +455,7 @@ Partial Public Class frmMain
     End Sub
 
     ' Renaming files.
-    Private Sub WorkFolderRenamed(sender As Object, e As RenamedEventArgs)
+    Private Sub WorkFolderRenamed(sender As Object, e As RenamedEventArgs) Handles fleSysWatcher.Renamed
 
         ' The same wait for a stable length as in WorkFolderChanged. The new path is checked
         ' because the old one no longer exists.
@@ -468,7 +472,7 @@ Partial Public Class frmMain
         End Try
 
         lvwView.RemoveItem(System.IO.Path.GetFileNameWithoutExtension(e.OldName.ToUpper))
-        For Each infoLoop As FileInfo In workFolder.GetFiles(Filter)
+        For Each infoLoop As FileInfo In Options.workFolder.GetFiles(Filter)
             If infoLoop.FullName.ToUpper = e.FullPath.ToUpper Then
                 Dim newItem As New vCardDAL.vCardStream(infoLoop.FullName)
                 lvwView.AddItem(newItem)
@@ -497,7 +501,7 @@ Partial Public Class frmMain
     End Function
 
     Public Sub ThreadRefreshData()
-        If workFolder.Exists Then
+        If Options.workFolder.Exists Then
             ' The watcher stays off during the reload, so its events cannot add items twice while
             ' the list is rebuilt.
             GetFileWatcher().EnableRaisingEvents = False
@@ -508,7 +512,7 @@ Partial Public Class frmMain
 
                 lvwView.BeginUpdateColumnVisible()
 
-                For Each infoLoop As FileInfo In workFolder.GetFiles(Filter)
+                For Each infoLoop As FileInfo In Options.workFolder.GetFiles(Filter)
                     Dim newItem As New vCardDAL.vCardStream(infoLoop.FullName)
                     lvwView.AddItem(newItem)
                 Next
@@ -541,17 +545,17 @@ Partial Public Class frmMain
                     If droppedFile.Extension.ToUpper <> ".VCF" Then
                         MessageBox("The file {0} is not a vCard file.", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, droppedFile.FullName)
                     Else
-                        If Not File.Exists(workFolder.FullName & "\" & droppedFile.Name) Then
+                        If Not File.Exists(Options.workFolder.FullName & "\" & droppedFile.Name) Then
                             Try
-                                File.Copy(droppedFile.FullName, workFolder.FullName & "\" & droppedFile.Name)
+                                File.Copy(droppedFile.FullName, Options.workFolder.FullName & "\" & droppedFile.Name)
                             Catch ex As Exception
                                 MessageBox(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                             End Try
-                        ElseIf droppedFile.FullName <> workFolder.FullName & "\" & droppedFile.Name AndAlso MessageBox("The file {0} already exists. Do you want to replace it?", "Confirm", MessageBoxButtons.YesNo, MessageBoxIcon.Question, workFolder.FullName & "\" & droppedFile.Name) = DialogResult.Yes Then
+                        ElseIf droppedFile.FullName <> Options.workFolder.FullName & "\" & droppedFile.Name AndAlso MessageBox("The file {0} already exists. Do you want to replace it?", "Confirm", MessageBoxButtons.YesNo, MessageBoxIcon.Question, Options.workFolder.FullName & "\" & droppedFile.Name) = DialogResult.Yes Then
                             ' Errors are reported one file at a time, and the remaining files are
                             ' still imported.
                             Try
-                                File.Copy(droppedFile.FullName, workFolder.FullName & "\" & droppedFile.Name, True)
+                                File.Copy(droppedFile.FullName, Options.workFolder.FullName & "\" & droppedFile.Name, True)
                             Catch ex As Exception
                                 MessageBox(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                             End Try

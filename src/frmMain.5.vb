@@ -387,7 +387,7 @@ Partial Public Class frmMain
         Me.frmImagePreview = New frmImagePreview()
 
         frmFindDuplicates = New frmFindDuplicates(Me)
-        frmFindDuplicates2 = New frmFindDuplicates2(Me)
+        frmFindDuplicatesPlus = New frmFindDuplicates2(Me)
         Me.frmAddFormattedName = New frmAddFormattedName(Me)
         Me.frmAddPhonePref = New frmAddPhonePref(Me)
         Me.frmRenameFormattedName = New frmRenameFormattedName(Me)

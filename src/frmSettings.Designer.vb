@@ -48,7 +48,7 @@ Partial Class frmSettings
 		Me.btnCancel.TabIndex = 15
 		Me.btnCancel.Text = "Annulla"
 		Me.OpenFileDialog.DefaultExt = "xml"
-		Me.OpenFileDialog.Filter = "File XML"
+		Me.OpenFileDialog.Filter = "vCard files (*.vcf)|*.vcf"
 		Me.OpenFileDialog.Title = "Seleziona un file di modello vCard"
 		Me.btnSelectFolder.AccessibleName = "btnFolder"
 		Me.btnSelectFolder.Location = New System.Drawing.Point(499, 7)

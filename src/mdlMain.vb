@@ -106,10 +106,10 @@ Module mdlMain
 
     Public Function MessageBox(ByVal strValue As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal Icon As MessageBoxIcon, ByVal ParamArray parameterValues() As Object) As DialogResult
         Dim text As String
-        If strValue.StartsWith("mb") Then
+        If strValue.StartsWith("mb") OrElse strValue.StartsWith("msg") Then
             text = GetStrValue(strValue, parameterValues)
         Else
-            text = strValue
+            text = String.Format(strValue, parameterValues)
         End If
 
         If caption.StartsWith("mb") Then caption = GetStrValue(caption, parameterValues)
@@ -120,11 +120,20 @@ Module mdlMain
         Return String.Format(rm.GetString(strValue), parameterValues)
     End Function
 
+    Public Function LoadResString(ByVal ID As Integer) As String
+        Return rm.GetString(CStr(ID))
+    End Function
+
     Public Sub ProcessStart(ByVal strValue As String)
         Dim myProcess As New System.Diagnostics.Process
         myProcess.StartInfo = New System.Diagnostics.ProcessStartInfo(strValue)
         myProcess.StartInfo.UseShellExecute = True
-        myProcess.Start()
+        Try
+            myProcess.Start()
+        Catch ex As System.ComponentModel.Win32Exception
+            ' Mono on Linux cannot shell-execute URLs and documents; the desktop's opener can.
+            System.Diagnostics.Process.Start("xdg-open", """" & strValue & """")
+        End Try
     End Sub
 
 End Module

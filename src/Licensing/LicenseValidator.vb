@@ -7,7 +7,7 @@ Namespace Global.Licensing
 Module LicenseValidator
     Private Function DecodeKey(ByVal encodedKey As String) As String
         Try
-            Dim decrypted As Byte() = Decrypt(Convert.FromBase64String(encodedKey))
+            Dim decrypted As Byte() = Decrypt(System.Convert.FromBase64String(encodedKey))
             Dim u As New System.Text.UTF8Encoding
             Dim d As String = New String(u.GetChars(decrypted))
             Dim i As Integer

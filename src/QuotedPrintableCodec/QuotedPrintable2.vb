@@ -56,7 +56,7 @@ Namespace Global.QuotedPrintableCodec
 			A = 0
 			c = 0
 			While c < s.Length
-				Dim d = Asc(s(c))
+				Dim d = AscW(s(c))
 				If (d >= AscW("!"c) And d <= AscW("~"c)) And d <> AscW("="c) Or d = AscW(" "c) Or d = AscW(ControlChars.Tab) Then
 					result.Append(s(c))
 					A += 1
@@ -186,8 +186,9 @@ Namespace Global.QuotedPrintableCodec
 							result.Append(ChrW(&HD))
 						End If
 					End If
-					' Chr maps 128–255 through the current ANSI code page.
-					result.Append(Chr(x))
+					' ChrW keeps the byte as a Latin-1 character, which GetStringValue turns back into
+					' the same byte before applying the charset.
+					result.Append(ChrW(x))
 					p += 1
 				Else
 					' Raw CR and LF in the input are dropped rather than copied.

@@ -278,7 +278,7 @@ Public Class vCard
     ''' </summary>
     Public Function GetFN() As String
         For i As Integer = 0 To vitems.Count - 1
-            If vitems.Item(i).type = Types.FN Then Return CType(vitems(i).values(0), String).Replace("Z", "")
+            If vitems.Item(i).type = Types.FN Then Return CType(vitems(i).values(0), String)
 
         Next
         Return ""
@@ -300,8 +300,8 @@ Public Class vCard
         If fn Is Nothing Then
             Dim n As vItem = Getitem(Types.N)
             If Not n Is Nothing Then
-                ' 3 is the index of the colon in "FN:".
-                Dim fnitem As New vItem("FN:" & str, 3, Encoding.Normal, CharSet.Normal, Me)
+                ' 2 is the index of the colon in "FN:".
+                Dim fnitem As New vItem("FN:" & str, 2, Encoding.Normal, CharSet.Normal, Me)
                 vitems.Insert(vitems.IndexOf(n), fnitem)
 
             End If

@@ -747,24 +747,24 @@ Public Class vItem
                     ' lost when the line is rebuilt.
                     If ValidV4TypesForTypeProperty.Contains(type) Then
                         If type = Types.TEL Then
-                            If Not AddProps(GetType(TelPropTypeV4), strprop, True) Then propsReadOnly = True
+                            If Not AddProps(GetType(TelTypesVCard4), strprop, True) Then propsReadOnly = True
                         Else
-                            If Not AddProps(GetType(TypePropTypeV4), strprop, True) Then propsReadOnly = True
+                            If Not AddProps(GetType(TypesVCard4), strprop, True) Then propsReadOnly = True
                         End If
                     End If
                 Else
                     If type = Types.ADR Or type = Types.LABEL Then
-                        If Not AddProps(GetType(AddressPropType), strprop, True) Then propsReadOnly = True
+                        If Not AddProps(GetType(AdrTypes), strprop, True) Then propsReadOnly = True
                     ElseIf type = Types.PHOTO Or type = Types.LOGO Then
-                        If Not AddProps(GetType(ImagePropType), strprop, True) Then propsReadOnly = True
+                        If Not AddProps(GetType(PhotoTypes), strprop, True) Then propsReadOnly = True
                     ElseIf type = Types.TEL Then
-                        If Not AddProps(GetType(TelPropType), strprop, True) Then propsReadOnly = True
+                        If Not AddProps(GetType(TelTypes), strprop, True) Then propsReadOnly = True
                     ElseIf type = Types.EMAIL Then
-                        If Not AddProps(GetType(EmailPropTypeParamsV2), GetType(EmailPropTypeParamsV3), strprop, True) Then propsReadOnly = True
+                        If Not AddProps(GetType(EmailTypes), GetType(EmailSubTypes), strprop, True) Then propsReadOnly = True
                     ElseIf type = Types.KEY Then
-                        If Not AddProps(GetType(KeyPropType), strprop, True) Then propsReadOnly = True
+                        If Not AddProps(GetType(KeyTypes), strprop, True) Then propsReadOnly = True
                     ElseIf type = Types.SOUND Then
-                        If Not AddProps(GetType(SoundPropType), strprop, True) Then propsReadOnly = True
+                        If Not AddProps(GetType(SoundTypes), strprop, True) Then propsReadOnly = True
                     ElseIf type = Types.X Then
                         props.Add("TYPE=" & strprop)
                         propsReadOnly = True
@@ -777,17 +777,17 @@ Public Class vItem
                     props.Add(strprop)
                     propsReadOnly = True
                 ElseIf type = Types.ADR Or type = Types.LABEL Then
-                    If Not AddProps(GetType(AddressPropType), strprop, False) Then propsReadOnly = True
+                    If Not AddProps(GetType(AdrTypes), strprop, False) Then propsReadOnly = True
                 ElseIf type = Types.PHOTO Or type = Types.LOGO Then
-                    If Not AddProps(GetType(ImagePropType), strprop, False) Then propsReadOnly = True
+                    If Not AddProps(GetType(PhotoTypes), strprop, False) Then propsReadOnly = True
                 ElseIf type = Types.TEL Then
-                    If Not AddProps(GetType(TelPropType), strprop, False) Then propsReadOnly = True
+                    If Not AddProps(GetType(TelTypes), strprop, False) Then propsReadOnly = True
                 ElseIf type = Types.EMAIL Then
-                    If Not AddProps(GetType(EmailPropTypeParamsV2), GetType(EmailPropTypeParamsV3), strprop, False) Then propsReadOnly = True
+                    If Not AddProps(GetType(EmailTypes), GetType(EmailSubTypes), strprop, False) Then propsReadOnly = True
                 ElseIf type = Types.KEY Then
-                    If Not AddProps(GetType(KeyPropType), strprop, False) Then propsReadOnly = True
+                    If Not AddProps(GetType(KeyTypes), strprop, False) Then propsReadOnly = True
                 ElseIf type = Types.SOUND Then
-                    If Not AddProps(GetType(SoundPropType), strprop, False) Then propsReadOnly = True
+                    If Not AddProps(GetType(SoundTypes), strprop, False) Then propsReadOnly = True
                 Else
                     props.Add(strprop)
                 End If

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Xml
-Imports vCardOrganizer.vCardDAL.Enums
 
 Namespace vCardDAL
 ''' <summary>

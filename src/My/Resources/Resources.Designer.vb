@@ -41,6 +41,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to ApplicationTitleText.
+        '''</summary>
+        Friend ReadOnly Property ApplicationTitle() As String
+            Get
+                Return ResourceManager.GetString("ApplicationTitle", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
         Friend ReadOnly Property arrow_divide() As System.Drawing.Bitmap
@@ -97,6 +106,15 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("calculator", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to The new-card template {0} cannot be found..
+        '''</summary>
+        Friend ReadOnly Property CantFindNewTemplate() As String
+            Get
+                Return ResourceManager.GetString("CantFindNewTemplate", resourceCulture)
             End Get
         End Property
         
@@ -187,6 +205,61 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("lightning", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Arial.
+        '''</summary>
+        Friend ReadOnly Property ListViewPrint_fntRighe() As String
+            Get
+                Return ResourceManager.GetString("ListViewPrint_fntRighe", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Arial.
+        '''</summary>
+        Friend ReadOnly Property ListViewPrint_fntTitleCol() As String
+            Get
+                Return ResourceManager.GetString("ListViewPrint_fntTitleCol", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Arial.
+        '''</summary>
+        Friend ReadOnly Property ListViewPrint_frtTitleDoc() As String
+            Get
+                Return ResourceManager.GetString("ListViewPrint_frtTitleDoc", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to 
+        '''  .
+        '''</summary>
+        Friend ReadOnly Property ListViewPrint_line_feed() As String
+            Get
+                Return ResourceManager.GetString("ListViewPrint_line_feed", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to The folder {0} does not exist..
+        '''</summary>
+        Friend ReadOnly Property NoDirectory() As String
+            Get
+                Return ResourceManager.GetString("NoDirectory", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to This function is available in the registered version only..
+        '''</summary>
+        Friend ReadOnly Property NoLicense() As String
+            Get
+                Return ResourceManager.GetString("NoLicense", resourceCulture)
             End Get
         End Property
         
@@ -287,6 +360,105 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("resultset_previous", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Attention.
+        '''</summary>
+        Friend ReadOnly Property SnAttention() As String
+            Get
+                Return ResourceManager.GetString("SnAttention", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Copy to clipboard.
+        '''</summary>
+        Friend ReadOnly Property SnCopyClipboard() As String
+            Get
+                Return ResourceManager.GetString("SnCopyClipboard", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Erase.
+        '''</summary>
+        Friend ReadOnly Property SnErase() As String
+            Get
+                Return ResourceManager.GetString("SnErase", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Image size.
+        '''</summary>
+        Friend ReadOnly Property SnImageDim() As String
+            Get
+                Return ResourceManager.GetString("SnImageDim", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Image size: .
+        '''</summary>
+        Friend ReadOnly Property SnImageSize() As String
+            Get
+                Return ResourceManager.GetString("SnImageSize", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Move down.
+        '''</summary>
+        Friend ReadOnly Property SnMoveDown() As String
+            Get
+                Return ResourceManager.GetString("SnMoveDown", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Move up.
+        '''</summary>
+        Friend ReadOnly Property SnMoveUp() As String
+            Get
+                Return ResourceManager.GetString("SnMoveUp", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to  pixels.
+        '''</summary>
+        Friend ReadOnly Property SnPixels() As String
+            Get
+                Return ResourceManager.GetString("SnPixels", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Save image as....
+        '''</summary>
+        Friend ReadOnly Property SnSaveAs() As String
+            Get
+                Return ResourceManager.GetString("SnSaveAs", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to 0 x 0.
+        '''</summary>
+        Friend ReadOnly Property SnZero() As String
+            Get
+                Return ResourceManager.GetString("SnZero", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to ImageSaveFilter.
+        '''</summary>
+        Friend ReadOnly Property VcfJpgStr() As String
+            Get
+                Return ResourceManager.GetString("VcfJpgStr", resourceCulture)
             End Get
         End Property
         
