@@ -436,9 +436,10 @@ Partial Public Class frmMain
             End Try
         End If
 
-        ' A change is handled as remove then add. Items are keyed by the upper-cased file name
-        ' without its extension.
-        If e.ChangeType = WatcherChangeTypes.Deleted Or e.ChangeType = WatcherChangeTypes.Changed Then
+        ' A change or a creation is handled as remove then add, so a file whose Changed event
+        ' comes before its Created event is still listed once. Items are keyed by the upper-cased
+        ' file name without its extension.
+        If e.ChangeType <> WatcherChangeTypes.Renamed Then
             lvwView.RemoveItem(System.IO.Path.GetFileNameWithoutExtension(e.Name.ToUpper))
         End If
 

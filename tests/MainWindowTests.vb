@@ -1,0 +1,230 @@
+Imports System.Windows.Forms
+Imports vCardOrganizer.vCardDAL
+
+''' <summary>
+''' The main window on a work folder: listing, filter, watcher, views, clipboard, delete, merge, split,
+''' new card, file manager, printing, backup and restore, help, and closing.
+''' </summary>
+Public Class MainWindowTests
+    Implements IDisposable
+
+    Private ReadOnly folder As New WorkFolder
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        folder.Dispose()
+    End Sub
+
+    Private Sub ThreeFiles()
+        folder.Card("hans.vcf", "BEGIN:VCARD", "VERSION:2.1", "N;CHARSET=UTF-8;ENCODING=QUOTED-PRINTABLE:=C3=84rger;Hans",
+                    "TEL;WORK;VOICE:+49 30 1234", "TEL;CELL:+49 170 555", "TEL;PREF;HOME:+49 30 999", "EMAIL;INTERNET:hans@example.org", "END:VCARD")
+        folder.Card("multi.vcf", "BEGIN:VCARD", "VERSION:3.0", "N:Dupont;Françoise;;;", "FN:Françoise Dupont", "END:VCARD",
+                    "BEGIN:VCARD", "VERSION:4.0", "N:Müller;Jürgen;;;", "END:VCARD")
+        folder.Card("bad.vcf", "this is no card")
+    End Sub
+
+    ''' <summary>Opens the main window the way mdlMain.Main does and waits until the list is read.</summary>
+    Private Function Open(Optional count As Integer = 3) As frmMain
+        Dim main As New frmMain
+        main.Show()
+        Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = count AndAlso main.GetFileWatcher().EnableRaisingEvents))
+        Return main
+    End Function
+
+    Private Function Row(main As frmMain, name As String) As ListViewItem
+        Return main.lvwView.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = name)
+    End Function
+
+    <Fact>
+    Public Sub StartsOnAFolderAndListsItsCards()
+        ThreeFiles()
+        For Each args In {({folder.Path}), (New String() {})}
+            Dim title As String = Nothing, rows As String()() = Nothing, icons As Integer() = Nothing
+            Ui.Run(Sub()
+                       Ui.ExpectForm(Of frmMain)(
+                           Sub(main)
+                               Ui.WaitFor(Function() main.lvwView.Items.Count = 3 AndAlso main.ToolStripStatusLabel.Text = "")
+                               title = main.Text
+                               Dim sorted = main.lvwView.Items.Cast(Of ListViewItem).OrderBy(Function(i) i.Text).ToArray()
+                               rows = sorted.Select(Function(i) i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray()).ToArray()
+                               icons = sorted.Select(Function(i) i.ImageIndex).ToArray()
+                               main.Close()
+                           End Sub)
+                       mdlMain.Main(args)
+                   End Sub)
+            Dim ver = GetType(frmMain).Assembly.GetName().Version
+            Assert.Contains(" v." & ver.Major & "." & ver.Minor, title)
+            Assert.Equal({"bad", "", "", "", "", "", "", ""}, rows(0))
+            Assert.Equal({"hans", "Ärger; Hans", "+49 30 1234", "+49 30 999", "+49 30 1234", "+49 30 999", "+49 170 555", "hans@example.org"}, rows(1))
+            Assert.Equal("multi", rows(2)(0))
+            Assert.Equal({4, 0, 1}, icons)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub FilterShowsOnlyFilesStartingWithItsText()
+        ThreeFiles()
+        Ui.Run(Sub()
+                   Dim main = Open()
+                   main.txtFilter.Text = "h"
+                   Ui.Key(main.txtFilter.Control, ControlChars.Cr)
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 1))
+                   Assert.Equal("hans", main.lvwView.Items(0).Text)
+                   main.txtFilter.Text = "m"
+                   Ui.Click(main.ToolStripFilter)
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 1 AndAlso main.lvwView.Items(0).Text = "multi"))
+                   main.txtFilter.Text = ""
+                   folder.Card("new.vcf", "BEGIN:VCARD", "VERSION:3.0", "FN:New", "END:VCARD")
+                   Ui.Click(main.ToolStripRefresh)
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 4))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WatcherFollowsTheFolder()
+        ThreeFiles()
+        Ui.Run(Sub()
+                   Dim main = Open()
+                   folder.Card("added.vcf", "BEGIN:VCARD", "VERSION:3.0", "N:Added;Anna;;;", "END:VCARD")
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Cast(Of ListViewItem).Any(Function(i) i.Text = "added")), "added")
+                   folder.Card("added.vcf", "BEGIN:VCARD", "VERSION:3.0", "N:Changed;Anna;;;", "END:VCARD")
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Cast(Of ListViewItem).Any(Function(i) i.Text = "added" AndAlso i.SubItems(1).Text = "Changed; Anna")), "changed")
+                   File.Move(Path.Combine(folder.Path, "added.vcf"), Path.Combine(folder.Path, "renamed.vcf"))
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t).SequenceEqual({"bad", "hans", "multi", "renamed"})), String.Join(",", main.lvwView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text)))
+                   File.Delete(Path.Combine(folder.Path, "renamed.vcf"))
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 3), "deleted")
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ViewsColumnsAndSorting()
+        ThreeFiles()
+        Ui.Run(Sub()
+                   Dim main = Open()
+                   For Each pair In {(main.mnuTitles, View.LargeIcon), (main.mnuIcons, View.SmallIcon), (main.mnuList, View.List), (main.mnuDetails, View.Details)}
+                       Ui.Click(pair.Item1)
+                       Assert.Equal(pair.Item2, main.lvwView.View)
+                       Assert.True(pair.Item1.Checked)
+                   Next
+                   Assert.Equal({"Name", "Fullname", "Phone", "Email"}, main.lvwView.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text).ToArray())
+                   Ui.Click(main.fileCol4)
+                   Assert.Contains(main.lvwView.Columns.Cast(Of ColumnHeader), Function(c) c.Text = "Fax")
+                   Ui.Click(main.fileCol4)
+                   Ui.Click(main.fileCol1)
+                   Assert.DoesNotContain(main.lvwView.Columns.Cast(Of ColumnHeader), Function(c) c.Text = "Fax" OrElse c.Text = "Fullname")
+                   Ui.Click(main.fileCol1)
+
+                   Dim clickColumn = Sub(i As Integer) GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.lvwView, {New ColumnClickEventArgs(i)})
+                   Dim names = Function() main.lvwView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+                   clickColumn(0)
+                   Assert.Equal({"bad", "hans", "multi"}, names())
+                   clickColumn(0)
+                   Assert.Equal({"multi", "hans", "bad"}, names())
+                   Assert.Equal(SortOrder.Descending, main.lvwView.SortOrder)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CopyPasteAndDropCardFiles()
+        ThreeFiles()
+        Dim outside = Path.Combine(folder.Path & ".in")
+        Directory.CreateDirectory(outside)
+        Try
+            Dim anna = Path.Combine(outside, "anna.vcf"), note = Path.Combine(outside, "note.txt"), hans = Path.Combine(outside, "hans.vcf")
+            File.WriteAllText(anna, "BEGIN:VCARD" & vbCrLf & "VERSION:3.0" & vbCrLf & "FN:Anna" & vbCrLf & "END:VCARD" & vbCrLf)
+            File.WriteAllText(note, "text")
+            File.WriteAllText(hans, "BEGIN:VCARD" & vbCrLf & "VERSION:3.0" & vbCrLf & "FN:Other Hans" & vbCrLf & "END:VCARD" & vbCrLf)
+            Ui.Run(Sub()
+                       Dim main = Open()
+                       Row(main, "hans").Selected = True
+                       Row(main, "multi").Selected = True
+                       Ui.Click(main.CopyToolStripMenuItem)
+                       Dim copied = CType(Clipboard.GetDataObject().GetData(DataFormats.FileDrop), String())
+                       Assert.Equal({"hans.vcf", "multi.vcf"}, copied.Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+
+                       Dim data As New DataObject
+                       data.SetData(DataFormats.FileDrop, True, {anna, note})
+                       Clipboard.SetDataObject(data, True)
+                       Ui.ExpectMessage()
+                       Ui.Click(main.mnuPaste)
+                       Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 4))
+                       Assert.Contains(note, Ui.Messages.Single())
+                       Assert.False(File.Exists(Path.Combine(folder.Path, "note.txt")))
+
+                       Ui.ExpectMessage(DialogResult.Yes)
+                       Dim drop As New DataObject(DataFormats.FileDrop, New String() {hans})
+                       GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.lvwView, {New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+                       Assert.True(Ui.WaitFor(Function() Row(main, "hans").SubItems(1).Text = ""))
+                       Assert.Equal("Other Hans", folder.Read("hans.vcf").GetFN())
+                   End Sub)
+        Finally
+            Directory.Delete(outside, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesSelectedFilesAfterConfirmation()
+        ThreeFiles()
+        Ui.Run(Sub()
+                   Dim main = Open()
+                   Ui.ExpectMessage()
+                   Ui.Click(main.DeleteToolStripMenuItem)
+                   Assert.Equal(3, Directory.GetFiles(folder.Path).Length)
+                   Row(main, "bad").Selected = True
+                   Row(main, "multi").Selected = True
+                   Ui.ExpectMessage(DialogResult.No)
+                   Ui.Click(main.DeleteToolStripMenuItem)
+                   Assert.Equal(3, Directory.GetFiles(folder.Path).Length)
+                   Ui.ExpectMessage(DialogResult.Yes)
+                   Ui.Click(main.DeleteToolStripMenuItem)
+                   Assert.Equal({"hans.vcf"}, Directory.GetFiles(folder.Path).Select(Function(f) Path.GetFileName(f)).ToArray())
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 1))
+                   Assert.Equal(3, Ui.Messages.Count)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MergeJoinsTheSelectedFiles()
+        ThreeFiles()
+        Ui.Run(Sub()
+                   Dim main = Open()
+                   Row(main, "hans").Selected = True
+                   Ui.ExpectMessage()
+                   Ui.Click(main.MergeToolStripMenuItem1)
+                   Assert.Single(Ui.Messages)
+                   Row(main, "multi").Selected = True
+                   Ui.ExpectInput("together")
+                   Ui.Click(main.MergeToolStripMenuItem1)
+                   Dim merged = folder.Read("together.vcf")
+                   Assert.Equal(3, merged.vCardCollection.Count)
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 4))
+
+                   Row(main, "hans").Selected = True
+                   Row(main, "bad").Selected = True
+                   Ui.ExpectInput("together")
+                   Ui.ExpectMessage(DialogResult.No)
+                   Ui.Click(main.MergeToolStripMenuItem1)
+                   Assert.Contains("together.vcf already exists", Ui.Messages.Last())
+                   Assert.Equal(3, folder.Read("together.vcf").vCardCollection.Count)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SplitWritesOneFilePerCard()
+        ThreeFiles()
+        folder.Card("nameless.vcf", "BEGIN:VCARD", "VERSION:3.0", "NOTE:first", "END:VCARD", "BEGIN:VCARD", "VERSION:3.0", "NOTE:second", "END:VCARD")
+        Ui.Run(Sub()
+                   Dim main = Open(4)
+                   Ui.ExpectMessage()
+                   Ui.Click(main.SplitToolStripMenuItem)
+                   Assert.Single(Ui.Messages)
+                   Row(main, "multi").Selected = True
+                   Row(main, "nameless").Selected = True
+                   Row(main, "hans").Selected = True
+                   Ui.Click(main.SplitToolStripMenuItem)
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 8 AndAlso main.lvwView.SelectedItems.Count = 0))
+                   Dim names = Directory.GetFiles(folder.Path).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal).ToArray()
+                   Assert.Equal({"Françoise Dupont.vcf", "Müller Jürgen.vcf", "bad.vcf", "hans.vcf", "multi.vcf", "nameless - 0.vcf", "nameless - 1.vcf", "nameless.vcf"}, names)
+                   Assert.Equal("Müller Jürgen", folder.Read("Müller Jürgen.vcf").vCardCollection(0).GetN())
+               End Sub)
+    End Sub
+End Class
