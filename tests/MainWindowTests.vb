@@ -1,3 +1,4 @@
+Imports System.Threading
 Imports System.Windows.Forms
 Imports vCardOrganizer.vCardDAL
 
@@ -227,4 +228,227 @@ Public Class MainWindowTests
                    Assert.Equal("Müller Jürgen", folder.Read("Müller Jürgen.vcf").vCardCollection(0).GetN())
                End Sub)
     End Sub
+
+    Private Shared Sub Raise(target As Control, method As String, args As EventArgs)
+        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {args})
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub OpensEditorsAndRefusesToCloseWhileOneIsOpen()
+        ThreeFiles()
+        Ui.Run(Sub()
+                   Dim main = Open()
+                   Ui.Click(main.SelectAllToolStripMenuItem)
+                   Assert.Equal(3, main.lvwView.SelectedItems.Count)
+                   main.lvwView.FocusedItem = Row(main, "hans")
+                   Raise(main.lvwView, "OnDoubleClick", EventArgs.Empty)
+                   Dim editor = Assert.IsType(Of frmDataView)(Assert.Single(frmMain.ChildForms))
+                   Assert.Equal("hans.vcf", editor.Text)
+                   Ui.Key(main.lvwView, ControlChars.Cr)
+                   Ui.Click(main.OpenToolStripMenuItem)
+                   Assert.Single(frmMain.ChildForms)
+                   main.lvwView.FocusedItem = Row(main, "multi")
+                   Ui.Key(main.lvwView, ControlChars.Cr)
+                   Assert.Equal(2, frmMain.ChildForms.Count)
+
+                   Ui.ExpectMessage()
+                   main.Close()
+                   Assert.True(main.Visible)
+                   Assert.Equal("Close the open cards first.", Ui.Messages.Single())
+                   For Each f As Form In frmMain.ChildForms.ToArray()
+                       f.Close()
+                   Next
+                   Assert.Empty(frmMain.ChildForms)
+                   Ui.Click(main.ExitToolStripMenuItem)
+                   Assert.False(main.Visible)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewOpensTheTemplateWrittenWhenMissing()
+        ThreeFiles()
+        Ui.Run(Sub()
+                   Dim main = Open()
+                   Assert.True(File.Exists(folder.Path & ".template.vcf"))
+                   Ui.Click(main.NewToolStripMenuItem)
+                   Dim editor = Assert.IsType(Of frmDataView)(Assert.Single(frmMain.ChildForms))
+                   Assert.Equal("New contact", editor.Text)
+                   Assert.Equal(Options.newtemplate.FullName, editor.vCardStream.FileInfo.FullName)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FirstStartCopiesTheSampleCards()
+        Dim home = folder.Path & ".home"
+        Using program = StartProgram(home)
+            Try
+                Dim sample = Path.Combine(home, "vCardOrganizer", "Sample Contact.vcf")
+                Assert.True(SpinWait.SpinUntil(Function() File.Exists(sample) AndAlso File.Exists(Path.Combine(home, "vCardOrganizer.vcf")), 30000))
+                Assert.False(program.HasExited)
+            Finally
+                If Not program.HasExited Then program.Kill()
+                Directory.Delete(home, True)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SettingsOfTheWindowAreKeptForTheNextStart()
+        ThreeFiles()
+        Ui.Run(Sub()
+                   Dim main = Open()
+                   Dim directions = main.mnuDirections.Checked, rev = main.mnuUpdateREV.Checked
+                   Ui.Click(main.mnuDirections)
+                   Ui.Click(main.mnuUpdateREV)
+                   Ui.Click(main.mnuSkype)
+                   Assert.Equal({Not directions, Not rev}, {Options.GetDirections, Options.UpdateREV})
+                   Ui.Click(main.mnuList)
+                   Ui.Click(main.fileCol6)
+                   main.lvwView.SortByColumn(0, SortOrder.Descending)
+                   main.Bounds = New Rectangle(40, 50, 640, 420)
+                   Ui.Click(main.ExitToolStripMenuItem)
+
+                   Options.LoadOptions()
+                   Assert.Equal({Not directions, Not rev}, {Options.GetDirections, Options.UpdateREV})
+                   Dim again = Open()
+                   Assert.Equal(View.List, again.lvwView.View)
+                   Assert.True(again.fileCol6.Checked)
+                   Assert.Contains(again.lvwView.Columns.Cast(Of ColumnHeader), Function(c) c.Text = "Home")
+                   Assert.Equal({"multi", "hans", "bad"}, again.lvwView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
+                   Assert.Equal(New Rectangle(40, 50, 640, 420), again.Bounds)
+                   Assert.Equal(Not directions, again.mnuDirections.Checked)
+               End Sub)
+    End Sub
+    <Fact>
+    Public Sub BrowseFolderStartsTheFileManager()
+        ThreeFiles()
+        Ui.Run(Sub()
+                   Dim main = Open()
+                   Ui.Click(main.BrowseFolderToolStripMenuItem)
+                   Assert.Equal("explorer.exe " & folder.Path, Stubs.NextLine())
+                   Row(main, "hans").Selected = True
+                   Ui.Click(main.ToolStripBrowse)
+                   Assert.Equal("explorer.exe /select," & Path.Combine(folder.Path, "hans.vcf"), Stubs.NextLine())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HelpReachesTheBrowserAndAboutOpens()
+        ThreeFiles()
+        Ui.Run(Sub()
+                   Dim main = Open()
+                   Ui.Click(main.IndexToolStripMenuItem)
+                   Assert.Equal("browser http://www.vendor.example/Documentation/vCardOrganizer2/", Stubs.NextLine())
+                   Ui.Click(main.CustomerSupportToolStripMenuItem)
+                   Assert.Equal("browser http://www.vendor.example/contact", Stubs.NextLine())
+                   Dim version As String = Nothing
+                   Ui.ExpectForm(Of frmAbout)(Sub(about)
+                                                  version = about.LabelVersion.Text
+                                                  about.Close()
+                                              End Sub)
+                   Ui.Click(main.AboutVCardOrganizerToolStripMenuItem)
+                   Assert.Equal("vCard Organizer version " & GetType(frmMain).Assembly.GetName().Version.ToString(), version)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BackupCopiesTheFolderIntoTheChosenOne()
+        ThreeFiles()
+        Dim target = folder.Path & ".backup"
+        Directory.CreateDirectory(target)
+        Try
+            Ui.Run(Sub()
+                       Dim main = Open()
+                       Ui.ExpectDialog(Of FolderBrowserDialog)(Sub(d) d.SelectedPath = target)
+                       Ui.ExpectMessage()
+                       Ui.Click(main.BackupToolStripMenuItem)
+                       Assert.Equal({"bad.vcf", "hans.vcf", "multi.vcf"}, Directory.GetFiles(target).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+                       Assert.Equal("The files have been copied.", Ui.Messages.Single())
+
+                   End Sub)
+        Finally
+            Directory.Delete(target, True)
+        End Try
+    End Sub
+
+    Private Shared Function PhotoLine() As String
+        Using picture As New Bitmap(40, 30), stream As New MemoryStream
+            Graphics.FromImage(picture).Clear(Color.Red)
+            picture.Save(stream, Imaging.ImageFormat.Png)
+            Return "PHOTO;ENCODING=b;TYPE=PNG:" & Convert.ToBase64String(stream.ToArray())
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ImagePreviewShowsThePhotoOfTheSelectedCard()
+        ThreeFiles()
+        folder.Card("pia.vcf", "BEGIN:VCARD", "VERSION:3.0", "FN:Pia", PhotoLine(), "END:VCARD")
+        Ui.Run(Sub()
+                   Dim main = Open(4)
+                   Dim preview = Application.OpenForms.OfType(Of frmImagePreview)().FirstOrDefault()
+                   Ui.Click(main.mnuImagePreview)
+                   preview = Application.OpenForms.OfType(Of frmImagePreview)().Single()
+                   Assert.True(preview.Visible)
+                   Row(main, "pia").Selected = True
+                   Assert.True(Ui.WaitFor(Function() preview.picBox.Visible))
+                   Assert.Equal(New Size(40, 30), preview.picBox.Image.Size)
+                   Ui.Click(main.zoom50)
+                   Assert.Equal(New Size(20, 15), preview.picBox.Image.Size)
+                   Row(main, "pia").Selected = False
+                   Row(main, "hans").Selected = True
+                   Assert.True(Ui.WaitFor(Function() preview.lblNoImage.Visible))
+                   Ui.Click(main.mnuPreviewOnTop)
+                   Assert.True(preview.TopMost)
+                   Ui.Click(main.mnuImagePreview)
+                   Assert.False(preview.Visible)
+               End Sub)
+    End Sub
+
+    ''' <summary>Runs the built program as a user starts it, with a home folder of its own.</summary>
+    Private Function StartProgram(home As String, ParamArray args() As String) As Process
+        Directory.CreateDirectory(home)
+        Dim start As New ProcessStartInfo("mono", String.Join(" ", {New Uri(GetType(frmMain).Assembly.CodeBase).LocalPath}.Concat(args).Select(Function(a) """" & a & """"))) With {.UseShellExecute = False}
+        start.EnvironmentVariables("HOME") = home
+        Return Process.Start(start)
+    End Function
+
+    Private Shared Sub ClickAt(x As Integer, y As Integer)
+        Process.Start("xdotool", "mousemove " & x & " " & y & " click 1").WaitForExit()
+        Thread.Sleep(1500)
+    End Sub
+
+    <Fact>
+    Public Sub RestoreOpensANewWindowOnTheChosenFolder()
+        ThreeFiles()
+        Dim home = folder.Path & ".home"
+        Dim desktop = Path.Combine(home, "Desktop")
+        Directory.CreateDirectory(desktop)
+        Using program = StartProgram(home, folder.Path)
+            Try
+                Thread.Sleep(7000)
+                ClickAt(208, 34)    ' Tools
+                ClickAt(256, 218)   ' Restore...
+                ClickAt(555, 407)   ' the folder dialog's root, Desktop
+                ClickAt(650, 632)   ' OK
+                Dim restarted As Process = Nothing
+                Assert.True(SpinWait.SpinUntil(Function()
+                                                   restarted = Process.GetProcesses().FirstOrDefault(Function(p) p.Id <> program.Id AndAlso CommandLine(p).EndsWith(Path.GetFileName(New Uri(GetType(frmMain).Assembly.CodeBase).LocalPath) & " " & desktop))
+                                                   Return restarted IsNot Nothing
+                                               End Function, 15000))
+                restarted.Kill()
+            Finally
+                If Not program.HasExited Then program.Kill()
+                Directory.Delete(home, True)
+            End Try
+        End Using
+    End Sub
+
+    Private Shared Function CommandLine(p As Process) As String
+        Try
+            Return File.ReadAllText("/proc/" & p.Id & "/cmdline").Replace(ChrW(0), " ").Trim()
+        Catch ex As IOException
+            Return ""
+        End Try
+    End Function
 End Class

@@ -23,6 +23,7 @@ Public Module Ui
 
     Public Sub Run(body As Action)
         If uiThread Is Nothing Then
+            Stubs.Install()
             uiThread = New Thread(AddressOf Loop_) With {.IsBackground = True}
             uiThread.SetApartmentState(ApartmentState.STA)
             uiThread.Start()
@@ -214,3 +215,33 @@ Public Class WorkFolder
         End Try
     End Sub
 End Class
+
+''' <summary>
+''' The stand-ins in stubs/ take the place of the file manager, the browser (BROWSER, for xdg-open) and
+''' Skype, and record what they were handed in a log of this test run.
+''' </summary>
+Public Module Stubs
+    Public ReadOnly Folder As String = IO.Path.GetFullPath(IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(Stubs).Assembly.CodeBase).LocalPath), "..", "..", "..", "..", "stubs"))
+    Public ReadOnly Log As String = IO.Path.Combine(IO.Path.GetTempPath(), "vco-stubs-" & Guid.NewGuid().ToString("N") & ".log")
+
+    ''' <summary>Puts the stand-ins in place for every process the program starts; called once by Ui.</summary>
+    Public Sub Install()
+        Environment.SetEnvironmentVariable("PATH", Folder & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Environment.SetEnvironmentVariable("BROWSER", IO.Path.Combine(Folder, "browser"))
+        Environment.SetEnvironmentVariable("VCO_STUB_LOG", Log)
+    End Sub
+
+    ''' <summary>Waits for the next line a stand-in records, and returns it.</summary>
+    Public Function NextLine() As String
+        Dim line As String = Nothing
+        Ui.WaitFor(Function()
+                       If Not IO.File.Exists(Log) Then Return False
+                       Dim lines = IO.File.ReadAllLines(Log)
+                       If lines.Length = 0 Then Return False
+                       line = lines(0)
+                       IO.File.WriteAllLines(Log, lines.Skip(1))
+                       Return True
+                   End Function)
+        Return line
+    End Function
+End Module
