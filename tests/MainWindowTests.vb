@@ -451,4 +451,47 @@ Public Class MainWindowTests
             Return ""
         End Try
     End Function
+    ''' <summary>
+    ''' Page setup, print and preview of the list. The print goes to CUPS's PDF printer; libgdiplus leaves out
+    ''' text laid out in a rectangle when it prints, so the PDF is checked for its page, and the preview for
+    ''' the rows it lays out.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintsAndPreviewsTheList()
+        ThreeFiles()
+        Dim pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF")
+        Dim before = If(Directory.Exists(pdfs), Directory.GetFiles(pdfs), {})
+        Ui.Run(Sub()
+                   Dim main = Open()
+                   Dim laidOut = Function(name As String) GetType(ListViewPrint).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main.lvwView)
+                   Ui.ExpectDialog(Of PrintDialog)(Sub(d) Assert.Equal("PDF", d.PrinterSettings.PrinterName))
+                   Ui.Click(main.PrintToolStripMenuItem)
+                   Assert.Equal({3, 1}, {laidOut("prec"), laidOut("Counter")})
+
+                   Ui.Expect(Function(f)
+                                 Ui.Find(Of RadioButton)(f, "L&andscape").Checked = True
+                                 f.AcceptButton.PerformClick()
+                                 Return True
+                             End Function)
+                   Ui.Click(main.PageSetupToolStripMenuItem)
+                   Dim landscape As Boolean
+                   AddHandler CType(laidOut("_MyDoc"), Printing.PrintDocument).PrintPage, Sub(o, e) landscape = e.PageSettings.Landscape
+                   Ui.ExpectForm(Of PrintPreviewDialog)(Sub(d)
+                                                            Ui.WaitFor(Function() landscape)
+                                                            d.Close()
+                                                        End Sub)
+                   Ui.Click(main.PrintPreviewToolStripMenuItem)
+                   Assert.True(landscape)
+                   Assert.Equal({3, 1}, {laidOut("prec"), laidOut("Counter")})
+               End Sub)
+        Dim pdf As String = Nothing
+        Assert.True(SpinWait.SpinUntil(Function()
+                                           pdf = If(Directory.Exists(pdfs), Directory.GetFiles(pdfs).Except(before).FirstOrDefault(), Nothing)
+                                           Return pdf IsNot Nothing
+                                       End Function, 30000))
+        Thread.Sleep(1000)
+        Dim info = Process.Start(New ProcessStartInfo("pdfinfo", """" & pdf & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd()
+        File.Delete(pdf)
+        Assert.Matches("Pages: +1\n", info)
+    End Sub
 End Class

@@ -116,7 +116,11 @@ Public Module Ui
                    Dim owner = TryCast(f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f), T)
                    If owner Is Nothing Then Return False
                    fill(owner)
-                   f.DialogResult = button
+                   If button = DialogResult.OK AndAlso f.AcceptButton IsNot Nothing Then
+                       f.AcceptButton.PerformClick()
+                   Else
+                       f.DialogResult = button
+                   End If
                    Return True
                End Function)
     End Sub
@@ -129,6 +133,16 @@ Public Module Ui
                    Return True
                End Function)
     End Sub
+
+    ''' <summary>The control of type <typeparamref name="T"/> with this text, anywhere inside <paramref name="parent"/>.</summary>
+    Public Function Find(Of T As Control)(parent As Control, text As String) As T
+        For Each c As Control In parent.Controls
+            If TypeOf c Is T AndAlso c.Text = text Then Return DirectCast(c, T)
+            Dim inner = Find(Of T)(c, text)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
 
     Private Function MessageText(f As Form) As String
         Dim field = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
