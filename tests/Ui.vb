@@ -34,7 +34,7 @@ Public Module Ui
                      answers.Clear() : errors.Clear() : Messages.Clear()
                      Try
                          body()
-                         If errors.Count > 0 Then Throw New AggregateException(errors)
+                         If errors.Count > 0 Then Throw New AggregateException(String.Join(vbLf, errors), errors)
                          If answers.Count > 0 Then Throw New InvalidOperationException(answers.Count & " expected window(s) never opened")
                      Catch ex As Exception
                          failure = ExceptionDispatchInfo.Capture(ex)
@@ -43,6 +43,13 @@ Public Module Ui
                              f.Dispose()
                          Next
                          frmMain.ChildForms.Clear()
+                         ' Fields the editor rebuilt are left without a form; a window that takes the
+                         ' focus now lets the one that kept it lose it before the next test starts.
+                         Using focus As New Form
+                             focus.Show()
+                             focus.Focus()
+                             Pump(200)
+                         End Using
                          done.Set()
                      End Try
                  End Sub)
