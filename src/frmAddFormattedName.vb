@@ -29,9 +29,9 @@ Public Class frmAddFormattedName
     ''' </summary>
     Private Sub ClosingHandler(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
-        ' Closing is cancelled and the form only hidden, so the same instance and its settings can
-        ' be shown again.
-        e.Cancel = True
+        ' The form is only hidden, so the same instance and its settings can be shown again. A
+        ' modal close already keeps the form, and cancelling it would leave the owner disabled.
+        e.Cancel = Not Modal
 
         Me.Hide()
 

@@ -23,8 +23,8 @@ Public Class frmAddPhonePref
     ''' Hides instead of closing, so the form and its settings can be shown again.
     ''' </summary>
     Private Sub frmStringEdit_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
-        'Cancel closing
-        e.Cancel = True
+        'Cancel closing; a modal close already keeps the form, and cancelling it would leave the owner disabled
+        e.Cancel = Not Modal
         'Hide the form instead
         Me.Hide()
     End Sub

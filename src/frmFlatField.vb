@@ -29,9 +29,10 @@ Public Class frmFlatField
 
     End Sub
 
-    Private Sub frmFlatField_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub frmFlatField_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
-        e.Cancel = True
+        ' A modal close already keeps the form, and cancelling it would leave the owner disabled.
+        e.Cancel = Not Modal
         Me.Hide()
 
     End Sub

@@ -436,23 +436,20 @@ Partial Public Class frmMain
             End Try
         End If
 
-        ' A change or a creation is handled as remove then add, so a file whose Changed event
-        ' comes before its Created event is still listed once. Items are keyed by the upper-cased
-        ' file name without its extension.
-        If e.ChangeType <> WatcherChangeTypes.Renamed Then
-            lvwView.RemoveItem(System.IO.Path.GetFileNameWithoutExtension(e.Name.ToUpper))
-        End If
+        ' Every event is handled as remove then add back what is on disk, whatever order the events
+        ' come in: a Changed before its Created, or the Deleted of a name that was only renamed in
+        ' case, still leaves one row. Items are keyed by the upper-cased file name without its
+        ' extension.
+        lvwView.RemoveItem(System.IO.Path.GetFileNameWithoutExtension(e.Name.ToUpper))
 
-        If e.ChangeType = WatcherChangeTypes.Created Or e.ChangeType = WatcherChangeTypes.Changed Then
-            ' Re-scans with the current filter, so a file that does not match the filter text is
-            ' not added. Paths are compared upper-cased, so case is ignored.
-            For Each infoLoop As FileInfo In Options.workFolder.GetFiles(Filter)
-                If infoLoop.FullName.ToUpper = e.FullPath.ToUpper Then
-                    Dim newItem As New vCardDAL.vCardStream(infoLoop.FullName)
-                    lvwView.AddItem(newItem)
-                End If
-            Next
-        End If
+        ' Re-scans with the current filter, so a file that does not match the filter text is
+        ' not added. Paths are compared upper-cased, so case is ignored.
+        For Each infoLoop As FileInfo In Options.workFolder.GetFiles(Filter)
+            If infoLoop.FullName.ToUpper = e.FullPath.ToUpper Then
+                Dim newItem As New vCardDAL.vCardStream(infoLoop.FullName)
+                lvwView.AddItem(newItem)
+            End If
+        Next
     End Sub
 
     ' Renaming files.

@@ -31,9 +31,10 @@ Public Class frmRenameFormattedName
     ''' <summary>
     ''' Cancelling the close only hides the form, so the same instance can be shown again.
     ''' </summary>
-    Private Sub HideInsteadOfClose(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub HideInsteadOfClose(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
-        e.Cancel = True
+        ' A modal close already keeps the form, and cancelling it would leave the owner disabled.
+        e.Cancel = Not Modal
         Me.Hide()
 
     End Sub

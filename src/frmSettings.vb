@@ -37,11 +37,12 @@ Public Class frmSettings
     End Sub
 
     ''' <summary>
-    ''' Cancelling the close and hiding keeps this instance alive, so it can be shown again with its
-    ''' fields intact. Close() in OK and Cancel only hides it.
+    ''' Hiding keeps this instance alive, so it can be shown again with its fields intact. Close()
+    ''' in OK and Cancel only hides it: a modal close keeps the form, and cancelling it would leave
+    ''' the owner disabled, so only a modeless close is cancelled.
     ''' </summary>
     Private Sub frmSettings_OnClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        e.Cancel = True
+        e.Cancel = Not Modal
         Me.Hide()
     End Sub
 

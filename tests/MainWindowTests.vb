@@ -85,7 +85,8 @@ Public Class MainWindowTests
         ThreeFiles()
         Ui.Run(Sub()
                    Dim main = Open()
-                   folder.Card("added.vcf", "BEGIN:VCARD", "VERSION:3.0", "N:Added;Anna;;;", "END:VCARD")
+                   ' A file moved in arrives whole, as a copy from a file manager does.
+                   File.Move(folder.Card("../" & Path.GetFileName(folder.Path) & ".added", "BEGIN:VCARD", "VERSION:3.0", "N:Added;Anna;;;", "END:VCARD"), Path.Combine(folder.Path, "added.vcf"))
                    Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Cast(Of ListViewItem).Any(Function(i) i.Text = "added")), "added")
                    folder.Card("added.vcf", "BEGIN:VCARD", "VERSION:3.0", "N:Changed;Anna;;;", "END:VCARD")
                    Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Cast(Of ListViewItem).Any(Function(i) i.Text = "added" AndAlso i.SubItems(1).Text = "Changed; Anna")), "changed")

@@ -53,7 +53,7 @@ Public Module Ui
                          done.Set()
                      End Try
                  End Sub)
-        If Not done.Wait(180000) Then Throw New TimeoutException("the UI thread did not finish")
+        If Not done.Wait(60000) Then Throw New TimeoutException("the UI thread did not finish; open: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().Name & If(f.Modal, "*", ""))) & "; messages: " & String.Join(" | ", Messages))
         If failure IsNot Nothing Then failure.Throw()
     End Sub
 
@@ -71,15 +71,21 @@ Public Module Ui
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If f.Visible AndAlso f.Modal AndAlso Not handled.Contains(f) Then
                 handled.Add(f)
+                ' A dialog that is hidden is answered again the next time it is shown.
+                AddHandler f.VisibleChanged, Sub(o, a) If Not f.Visible Then handled.Remove(f)
                 Dim text As String = MessageText(f)
                 If text IsNot Nothing Then Messages.Add(text)
-                Dim answer = answers.FirstOrDefault(Function(a) a(f))
-                If answer Is Nothing Then
-                    errors.Add(New InvalidOperationException("unexpected window: " & f.Text & " " & text))
-                    f.DialogResult = DialogResult.Cancel
-                Else
-                    answers.Remove(answer)
-                End If
+                ' Answered from the window's own message loop rather than from this tick, so that
+                ' a window the answer opens in turn is seen by the next tick.
+                f.BeginInvoke(New Action(Sub()
+                                             Dim answer = answers.FirstOrDefault(Function(a) a(f))
+                                             If answer Is Nothing Then
+                                                 errors.Add(New InvalidOperationException("unexpected window: " & f.Text & " " & text))
+                                                 f.DialogResult = DialogResult.Cancel
+                                             Else
+                                                 answers.Remove(answer)
+                                             End If
+                                         End Sub))
             End If
         Next
     End Sub
@@ -125,11 +131,23 @@ Public Module Ui
                    fill(owner)
                    If button = DialogResult.OK AndAlso f.AcceptButton IsNot Nothing Then
                        f.AcceptButton.PerformClick()
-                   Else
+                   ElseIf button <> DialogResult.None Then
                        f.DialogResult = button
                    End If
                    Return True
                End Function)
+    End Sub
+
+    ''' <summary>The next open or save dialog gets <paramref name="file"/> typed into its file name box, then Open/Save.</summary>
+    Public Sub ExpectFile(file As String)
+        ExpectDialog(Of FileDialog)(Sub(d)
+                                        Dim field = Function(name As String) GetType(FileDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)
+                                        ' The dialog first goes to the file's folder, as a user would, then takes its name.
+                                        For Each typed In {IO.Path.GetDirectoryName(file), file}
+                                            CType(field("fileNameComboBox"), ComboBox).Text = typed
+                                            CType(field("openSaveButton"), Button).PerformClick()
+                                        Next
+                                    End Sub, DialogResult.None)
     End Sub
 
     ''' <summary>The next modal form of type <typeparamref name="T"/> is handed to <paramref name="use"/>.</summary>
