@@ -39,6 +39,12 @@ Public Module Ui
                      Catch ex As Exception
                          failure = ExceptionDispatchInfo.Capture(ex)
                      Finally
+                         ' Forms are hidden, then disposed, and their last messages handled here, so that
+                         ' none of them reaches the next test.
+                         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                             f.Hide()
+                         Next
+                         Pump(200)
                          For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
                              f.Dispose()
                          Next
