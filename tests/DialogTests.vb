@@ -14,13 +14,6 @@ Public Class DialogTests
         folder.Dispose()
     End Sub
 
-    Private Function Open(count As Integer) As frmMain
-        Dim main As New frmMain
-        main.Show()
-        Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = count AndAlso main.GetFileWatcher().EnableRaisingEvents))
-        Return main
-    End Function
-
     Private Shared Function Shown(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().Single(Function(f) f.Visible)
     End Function
@@ -48,7 +41,7 @@ Public Class DialogTests
     Public Sub FindSelectsTheCardsHoldingTheText()
         People()
         Ui.Run(Sub()
-                   Dim main = Open(4)
+                   Dim main = Ui.OpenMain(4)
                    Ui.Click(main.ToolStripFind)
                    Dim find = Shown(Of frmFind)()
                    find.txtFindText.Text = "road 1"
@@ -70,7 +63,7 @@ Public Class DialogTests
     Public Sub FindDuplicatesListsPairsSharingAValue()
         People()
         Ui.Run(Sub()
-                   Dim main = Open(4)
+                   Dim main = Ui.OpenMain(4)
                    Ui.Click(main.FindDuplicatesToolStripMenuItem)
                    Dim dup = Shown(Of frmFindDuplicates)()
                    Ui.ExpectMessage()
@@ -85,9 +78,9 @@ Public Class DialogTests
                    Assert.Equal({"anna.vcf,anne.vcf N", "anna.vcf,anne.vcf TEL", "anna.vcf,bert.vcf ADDRESS", "anna.vcf,bert.vcf EMAIL"}, rows())
 
                    dup.lvwView.FocusedItem = dup.lvwView.Items(0)
-                   GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dup.lvwView, {EventArgs.Empty})
+                   Ui.Raise(dup.lvwView, "OnDoubleClick", EventArgs.Empty)
                    Assert.Equal(2, frmMain.ChildForms.Count)
-                   GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dup.lvwView, {New KeyEventArgs(Keys.Delete)})
+                   Ui.Raise(dup.lvwView, "OnKeyUp", New KeyEventArgs(Keys.Delete))
                    Assert.Equal(3, dup.lvwView.Items.Count)
 
                    Ui.ExpectMessage(DialogResult.Yes)
@@ -107,7 +100,7 @@ Public Class DialogTests
         File.Copy(Path.Combine(folder.Path, "bert.vcf"), Path.Combine(other, "bert.vcf"))
         Try
             Ui.Run(Sub()
-                       Dim main = Open(4)
+                       Dim main = Ui.OpenMain(4)
                        main.GetType().GetMethod("OnFindDuplicatesPlusClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main, EventArgs.Empty})
                        Dim dup = Shown(Of frmFindDuplicates2)()
                        Assert.Same(main.GetFindDuplicatesPlusForm(), dup)
@@ -123,9 +116,9 @@ Public Class DialogTests
                        AwaitWorker(dup, "_backgroundWorkerAnalize", dup.btnStart)
                        Assert.Equal({"anna.vcf - bert.vcf eMail", "anna.vcf - copy.vcf Name"}, dup.lvwView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text).OrderBy(Function(r) r).ToArray())
                        dup.lvwView.FocusedItem = dup.lvwView.Items(0)
-                       GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dup.lvwView, {New KeyEventArgs(Keys.Enter)})
+                       Ui.Raise(dup.lvwView, "OnKeyUp", New KeyEventArgs(Keys.Enter))
                        Assert.Equal(2, frmMain.ChildForms.Count)
-                       GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dup.lvwView, {New KeyEventArgs(Keys.Delete)})
+                       Ui.Raise(dup.lvwView, "OnKeyUp", New KeyEventArgs(Keys.Delete))
                        Assert.Single(dup.lvwView.Items)
                    End Sub)
         Finally
@@ -147,7 +140,7 @@ Public Class DialogTests
     Public Sub AddFormattedNameBuildsFnFromN()
         People()
         Ui.Run(Sub()
-                   Dim main = Open(4)
+                   Dim main = Ui.OpenMain(4)
                    Dim carl = File.GetLastWriteTimeUtc(Path.Combine(folder.Path, "carl.vcf"))
                    RunTool(Of frmAddFormattedName)(main.AddFormattedNameToolStripMenuItem, Sub(d) d.lstFormat.SelectedIndex = 1)
                    Dim sep = Resources2.StringLookup.GetString(242111835 << 4 Xor -421182690)
@@ -165,7 +158,7 @@ Public Class DialogTests
     Public Sub AddPhonePrefixAddsAndRemovesIt()
         People()
         Ui.Run(Sub()
-                   Dim main = Open(4)
+                   Dim main = Ui.OpenMain(4)
                    Dim tels = Function(name As String) folder.Read(name).vCardCollection(0).vitems.Cast(Of vItem).Where(Function(i) i.type = Types.TEL).Select(Function(i) i.GetStringValue()).ToArray()
                    RunTool(Of frmAddPhonePref)(main.AddPhonePrefixToolStripMenuItem,
                                                Sub(d)
@@ -193,7 +186,7 @@ Public Class DialogTests
         People()
         folder.Card("two.vcf", "BEGIN:VCARD", "VERSION:3.0", "FN:One", "END:VCARD", "BEGIN:VCARD", "VERSION:3.0", "FN:Two", "END:VCARD")
         Ui.Run(Sub()
-                   Dim main = Open(5)
+                   Dim main = Ui.OpenMain(5)
                    RunTool(Of frmRenameFormattedName)(main.RenameFormattedNameToolStripMenuItem, Sub(d)
                                                                                               End Sub)
                    Assert.Equal({"Anna Alpha.vcf", "Anne.vcf", "bert.vcf", "carl.vcf", "two.vcf"}, Directory.GetFiles(folder.Path).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal).ToArray())
@@ -205,7 +198,7 @@ Public Class DialogTests
     Public Sub FlatFieldMergesCategories()
         People()
         Ui.Run(Sub()
-                   Dim main = Open(4)
+                   Dim main = Ui.OpenMain(4)
                    Dim anne = File.GetLastWriteTimeUtc(Path.Combine(folder.Path, "anne.vcf"))
                    RunTool(Of frmFlatField)(main.FlatFieldToolStripMenuItem, Sub(d) Assert.Equal("CATEGORIES", d.cboFlatField.Text))
                    Dim categories = folder.Read("anna.vcf").vCardCollection(0).vitems.Cast(Of vItem).Where(Function(i) i.type = Types.CATEGORIES).Select(Function(i) i.GetValue(0)).ToArray()
@@ -223,7 +216,7 @@ Public Class DialogTests
         File.WriteAllText(template, "BEGIN:VCARD" & vbCrLf & "VERSION:3.0" & vbCrLf & "N:;;;;" & vbCrLf & "END:VCARD" & vbCrLf)
         Try
             Ui.Run(Sub()
-                       Dim main = Open(4)
+                       Dim main = Ui.OpenMain(4)
                        Ui.ExpectForm(Of frmSettings)(
                            Sub(d)
                                Assert.Equal({folder.Path, Options.newtemplate.FullName, "556", "463"}, {d.txtWorkingFolder.Text, d.txtNewvCardTemplate.Text, d.txtWidth.Text, d.txtHeight.Text})
@@ -280,7 +273,7 @@ Public Class DialogTests
     <Fact>
     Public Sub AboutShowsTheTrialAndRefusesAKeyThatDoesNotValidate()
         Ui.Run(Sub()
-                   Dim main = Open(0)
+                   Dim main = Ui.OpenMain(0)
                    Ui.ExpectForm(Of frmAbout)(Sub(d)
                                                   Assert.Equal("vCard Organizer version " & GetType(frmMain).Assembly.GetName().Version.ToString(), d.LabelVersion.Text)
                                                   Assert.True(d.lblTrial.Visible AndAlso d.txtKey.Visible AndAlso Not d.txtUser.ReadOnly)

@@ -114,14 +114,14 @@ Public Class EditorTests
                    Ui.Click(editor.mnuGoToNext)
                    Assert.Equal("3 of 3", editor.lblPos.Text)
                    Ui.ExpectInput("2")
-                   GetType(ToolStripItem).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(editor.lblPos, {EventArgs.Empty})
+                   Ui.Raise(editor.lblPos, "OnDoubleClick", EventArgs.Empty)
                    Assert.Equal(("2 of 3", "Bert Beta"), (editor.lblPos.Text, fn()))
 
                    Dim name = Box(editor, "Bert Beta")
                    name.Text = "Bert Changed"
                    name.Modified = True
                    editor.FormToolStrip.Select()
-                   GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(name, {EventArgs.Empty})
+                   Ui.Raise(name, "OnLostFocus", EventArgs.Empty)
                    Ui.ExpectMessage(DialogResult.No)
                    Ui.Click(editor.ToolStripButtonNext)
                    Assert.Single(Ui.Messages)
@@ -148,23 +148,17 @@ Public Class EditorTests
                    Assert.Single(Ui.Messages)
                End Sub)
     End Sub
-    Private Shared Sub Raise(target As Object, method As String, args As EventArgs)
-        Dim type = If(TypeOf target Is ToolStripItem, GetType(ToolStripItem), GetType(Control))
-        type.GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {args})
-        Application.DoEvents()
-    End Sub
-
     ''' <summary>Types into a field as a user does: the key, the new text, then the field loses focus.</summary>
     Private Shared Sub Type(box As TextBox, text As String)
         box.FindForm().ActiveControl = box
-        Raise(box, "OnKeyDown", New KeyEventArgs(Keys.A))
-        Raise(box, "OnKeyPress", New KeyPressEventArgs("a"c))
+        Ui.Raise(box, "OnKeyDown", New KeyEventArgs(Keys.A))
+        Ui.Raise(box, "OnKeyPress", New KeyPressEventArgs("a"c))
         box.Text = text
         box.Modified = True
     End Sub
 
     Private Shared Sub Leave(box As TextBox)
-        Raise(box, "OnLostFocus", EventArgs.Empty)
+        Ui.Raise(box, "OnLostFocus", EventArgs.Empty)
     End Sub
 
     <Fact>
@@ -191,8 +185,8 @@ Public Class EditorTests
                    Assert.Equal(stamp, rev.StatusBar.Items(1).Text)
 
                    rev.ActiveControl = one
-                   Raise(one, "OnKeyDown", New KeyEventArgs(Keys.Tab))
-                   Raise(one, "OnKeyPress", New KeyPressEventArgs(ControlChars.Tab))
+                   Ui.Raise(one, "OnKeyDown", New KeyEventArgs(Keys.Tab))
+                   Ui.Raise(one, "OnKeyPress", New KeyPressEventArgs(ControlChars.Tab))
                    Assert.Equal("2", rev.ActiveControl.Text)
                End Sub)
     End Sub
@@ -358,8 +352,7 @@ Public Class EditorTests
     <Fact>
     Public Sub PrintsEveryCardOfTheFile()
         Dim file = Three()
-        Dim pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF")
-        Dim before = If(Directory.Exists(pdfs), Directory.GetFiles(pdfs), {})
+        Dim before = PdfPrinter.Jobs()
         Ui.Run(Sub()
                    Dim editor = Edit(file)
                    Dim printed = Function(name As String) GetType(frmDataView).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(editor)
@@ -381,14 +374,7 @@ Public Class EditorTests
                    Ui.Click(editor.mnuPrintPreview)
                    Assert.Equal({3, 1}, {printed("_printCardIndex"), printed("_currentIndex")})
                End Sub)
-        Dim pdf As String = Nothing
-        Assert.True(Threading.SpinWait.SpinUntil(Function()
-                                           pdf = If(Directory.Exists(pdfs), Directory.GetFiles(pdfs).Except(before).FirstOrDefault(), Nothing)
-                                           Return pdf IsNot Nothing
-                                       End Function, 30000))
-        Threading.Thread.Sleep(1000)
-        Dim info = Process.Start(New ProcessStartInfo("pdfinfo", """" & pdf & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd()
-        IO.File.Delete(pdf)
+        Dim info = PdfPrinter.NextJob(before)
         Assert.Matches("Pages: +1\n", info)
     End Sub
 
@@ -444,7 +430,7 @@ Public Class EditorTests
                        Assert.Equal("browser http://maps.google.com/maps?saddr=&daddr=ViaRoma1,Milano+20100+Italia", Stubs.NextLine())
 
                        Dim label = Function(text As String) editor.pnlClient.Controls.OfType(Of LinkLabel).Single(Function(l) l.Text = text)
-                       Dim click = Sub(l As LinkLabel) GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(l, {New LinkLabelLinkClickedEventArgs(l.Links(0))})
+                       Dim click = Sub(l As LinkLabel) Ui.Raise(l, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(l.Links(0)))
                        click(label("Sound"))
                        Dim played = Stubs.NextLine()
                        Assert.Matches("^browser .*\.mp3$", played)

@@ -23,14 +23,6 @@ Public Class MainWindowTests
         folder.Card("bad.vcf", "this is no card")
     End Sub
 
-    ''' <summary>Opens the main window the way mdlMain.Main does and waits until the list is read.</summary>
-    Private Function Open(Optional count As Integer = 3) As frmMain
-        Dim main As New frmMain
-        main.Show()
-        Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = count AndAlso main.GetFileWatcher().EnableRaisingEvents))
-        Return main
-    End Function
-
     Private Function Row(main As frmMain, name As String) As ListViewItem
         Return main.lvwView.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = name)
     End Function
@@ -65,7 +57,7 @@ Public Class MainWindowTests
     Public Sub FilterShowsOnlyFilesStartingWithItsText()
         ThreeFiles()
         Ui.Run(Sub()
-                   Dim main = Open()
+                   Dim main = Ui.OpenMain(3)
                    main.txtFilter.Text = "h"
                    Ui.Key(main.txtFilter.Control, ControlChars.Cr)
                    Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 1))
@@ -84,7 +76,7 @@ Public Class MainWindowTests
     Public Sub WatcherFollowsTheFolder()
         ThreeFiles()
         Ui.Run(Sub()
-                   Dim main = Open()
+                   Dim main = Ui.OpenMain(3)
                    ' A file moved in arrives whole, as a copy from a file manager does.
                    File.Move(folder.Card("../" & Path.GetFileName(folder.Path) & ".added", "BEGIN:VCARD", "VERSION:3.0", "N:Added;Anna;;;", "END:VCARD"), Path.Combine(folder.Path, "added.vcf"))
                    Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Cast(Of ListViewItem).Any(Function(i) i.Text = "added")), "added")
@@ -101,7 +93,7 @@ Public Class MainWindowTests
     Public Sub ViewsColumnsAndSorting()
         ThreeFiles()
         Ui.Run(Sub()
-                   Dim main = Open()
+                   Dim main = Ui.OpenMain(3)
                    For Each pair In {(main.mnuTitles, View.LargeIcon), (main.mnuIcons, View.SmallIcon), (main.mnuList, View.List), (main.mnuDetails, View.Details)}
                        Ui.Click(pair.Item1)
                        Assert.Equal(pair.Item2, main.lvwView.View)
@@ -115,7 +107,7 @@ Public Class MainWindowTests
                    Assert.DoesNotContain(main.lvwView.Columns.Cast(Of ColumnHeader), Function(c) c.Text = "Fax" OrElse c.Text = "Fullname")
                    Ui.Click(main.fileCol1)
 
-                   Dim clickColumn = Sub(i As Integer) GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.lvwView, {New ColumnClickEventArgs(i)})
+                   Dim clickColumn = Sub(i As Integer) Ui.Raise(main.lvwView, "OnColumnClick", New ColumnClickEventArgs(i))
                    Dim names = Function() main.lvwView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
                    clickColumn(0)
                    Assert.Equal({"bad", "hans", "multi"}, names())
@@ -136,7 +128,7 @@ Public Class MainWindowTests
             File.WriteAllText(note, "text")
             File.WriteAllText(hans, "BEGIN:VCARD" & vbCrLf & "VERSION:3.0" & vbCrLf & "FN:Other Hans" & vbCrLf & "END:VCARD" & vbCrLf)
             Ui.Run(Sub()
-                       Dim main = Open()
+                       Dim main = Ui.OpenMain(3)
                        Row(main, "hans").Selected = True
                        Row(main, "multi").Selected = True
                        Ui.Click(main.CopyToolStripMenuItem)
@@ -154,7 +146,7 @@ Public Class MainWindowTests
 
                        Ui.ExpectMessage(DialogResult.Yes)
                        Dim drop As New DataObject(DataFormats.FileDrop, New String() {hans})
-                       GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.lvwView, {New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+                       Ui.Raise(main.lvwView, "OnDragDrop", New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
                        Assert.True(Ui.WaitFor(Function() Row(main, "hans").SubItems(1).Text = ""))
                        Assert.Equal("Other Hans", folder.Read("hans.vcf").GetFN())
                    End Sub)
@@ -167,7 +159,7 @@ Public Class MainWindowTests
     Public Sub DeleteRemovesSelectedFilesAfterConfirmation()
         ThreeFiles()
         Ui.Run(Sub()
-                   Dim main = Open()
+                   Dim main = Ui.OpenMain(3)
                    Ui.ExpectMessage()
                    Ui.Click(main.DeleteToolStripMenuItem)
                    Assert.Equal(3, Directory.GetFiles(folder.Path).Length)
@@ -188,7 +180,7 @@ Public Class MainWindowTests
     Public Sub MergeJoinsTheSelectedFiles()
         ThreeFiles()
         Ui.Run(Sub()
-                   Dim main = Open()
+                   Dim main = Ui.OpenMain(3)
                    Row(main, "hans").Selected = True
                    Ui.ExpectMessage()
                    Ui.Click(main.MergeToolStripMenuItem1)
@@ -215,7 +207,7 @@ Public Class MainWindowTests
         ThreeFiles()
         folder.Card("nameless.vcf", "BEGIN:VCARD", "VERSION:3.0", "NOTE:first", "END:VCARD", "BEGIN:VCARD", "VERSION:3.0", "NOTE:second", "END:VCARD")
         Ui.Run(Sub()
-                   Dim main = Open(4)
+                   Dim main = Ui.OpenMain(4)
                    Ui.ExpectMessage()
                    Ui.Click(main.SplitToolStripMenuItem)
                    Assert.Single(Ui.Messages)
@@ -230,20 +222,15 @@ Public Class MainWindowTests
                End Sub)
     End Sub
 
-    Private Shared Sub Raise(target As Control, method As String, args As EventArgs)
-        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {args})
-        Application.DoEvents()
-    End Sub
-
     <Fact>
     Public Sub OpensEditorsAndRefusesToCloseWhileOneIsOpen()
         ThreeFiles()
         Ui.Run(Sub()
-                   Dim main = Open()
+                   Dim main = Ui.OpenMain(3)
                    Ui.Click(main.SelectAllToolStripMenuItem)
                    Assert.Equal(3, main.lvwView.SelectedItems.Count)
                    main.lvwView.FocusedItem = Row(main, "hans")
-                   Raise(main.lvwView, "OnDoubleClick", EventArgs.Empty)
+                   Ui.Raise(main.lvwView, "OnDoubleClick", EventArgs.Empty)
                    Dim editor = Assert.IsType(Of frmDataView)(Assert.Single(frmMain.ChildForms))
                    Assert.Equal("hans.vcf", editor.Text)
                    Ui.Key(main.lvwView, ControlChars.Cr)
@@ -270,7 +257,7 @@ Public Class MainWindowTests
     Public Sub NewOpensTheTemplateWrittenWhenMissing()
         ThreeFiles()
         Ui.Run(Sub()
-                   Dim main = Open()
+                   Dim main = Ui.OpenMain(3)
                    Assert.True(File.Exists(folder.Path & ".template.vcf"))
                    Ui.Click(main.NewToolStripMenuItem)
                    Dim editor = Assert.IsType(Of frmDataView)(Assert.Single(frmMain.ChildForms))
@@ -298,7 +285,7 @@ Public Class MainWindowTests
     Public Sub SettingsOfTheWindowAreKeptForTheNextStart()
         ThreeFiles()
         Ui.Run(Sub()
-                   Dim main = Open()
+                   Dim main = Ui.OpenMain(3)
                    Dim directions = main.mnuDirections.Checked, rev = main.mnuUpdateREV.Checked
                    Ui.Click(main.mnuDirections)
                    Ui.Click(main.mnuUpdateREV)
@@ -312,7 +299,7 @@ Public Class MainWindowTests
 
                    Options.LoadOptions()
                    Assert.Equal({Not directions, Not rev}, {Options.GetDirections, Options.UpdateREV})
-                   Dim again = Open()
+                   Dim again = Ui.OpenMain(3)
                    Assert.Equal(View.List, again.lvwView.View)
                    Assert.True(again.fileCol6.Checked)
                    Assert.Contains(again.lvwView.Columns.Cast(Of ColumnHeader), Function(c) c.Text = "Home")
@@ -325,7 +312,7 @@ Public Class MainWindowTests
     Public Sub BrowseFolderStartsTheFileManager()
         ThreeFiles()
         Ui.Run(Sub()
-                   Dim main = Open()
+                   Dim main = Ui.OpenMain(3)
                    Ui.Click(main.BrowseFolderToolStripMenuItem)
                    Assert.Equal("explorer.exe " & folder.Path, Stubs.NextLine())
                    Row(main, "hans").Selected = True
@@ -338,7 +325,7 @@ Public Class MainWindowTests
     Public Sub HelpReachesTheBrowserAndAboutOpens()
         ThreeFiles()
         Ui.Run(Sub()
-                   Dim main = Open()
+                   Dim main = Ui.OpenMain(3)
                    Ui.Click(main.IndexToolStripMenuItem)
                    Assert.Equal("browser http://www.vendor.example/Documentation/vCardOrganizer2/", Stubs.NextLine())
                    Ui.Click(main.CustomerSupportToolStripMenuItem)
@@ -360,7 +347,7 @@ Public Class MainWindowTests
         Directory.CreateDirectory(target)
         Try
             Ui.Run(Sub()
-                       Dim main = Open()
+                       Dim main = Ui.OpenMain(3)
                        Ui.ExpectDialog(Of FolderBrowserDialog)(Sub(d) d.SelectedPath = target)
                        Ui.ExpectMessage()
                        Ui.Click(main.BackupToolStripMenuItem)
@@ -386,7 +373,7 @@ Public Class MainWindowTests
         ThreeFiles()
         folder.Card("pia.vcf", "BEGIN:VCARD", "VERSION:3.0", "FN:Pia", PhotoLine(), "END:VCARD")
         Ui.Run(Sub()
-                   Dim main = Open(4)
+                   Dim main = Ui.OpenMain(4)
                    Dim preview = Application.OpenForms.OfType(Of frmImagePreview)().FirstOrDefault()
                    Ui.Click(main.mnuImagePreview)
                    preview = Application.OpenForms.OfType(Of frmImagePreview)().Single()
@@ -460,10 +447,9 @@ Public Class MainWindowTests
     <Fact>
     Public Sub PrintsAndPreviewsTheList()
         ThreeFiles()
-        Dim pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF")
-        Dim before = If(Directory.Exists(pdfs), Directory.GetFiles(pdfs), {})
+        Dim before = PdfPrinter.Jobs()
         Ui.Run(Sub()
-                   Dim main = Open()
+                   Dim main = Ui.OpenMain(3)
                    Dim laidOut = Function(name As String) GetType(ListViewPrint).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main.lvwView)
                    Ui.ExpectDialog(Of PrintDialog)(Sub(d) Assert.Equal("PDF", d.PrinterSettings.PrinterName))
                    Ui.Click(main.PrintToolStripMenuItem)
@@ -485,14 +471,7 @@ Public Class MainWindowTests
                    Assert.True(landscape)
                    Assert.Equal({3, 1}, {laidOut("prec"), laidOut("Counter")})
                End Sub)
-        Dim pdf As String = Nothing
-        Assert.True(SpinWait.SpinUntil(Function()
-                                           pdf = If(Directory.Exists(pdfs), Directory.GetFiles(pdfs).Except(before).FirstOrDefault(), Nothing)
-                                           Return pdf IsNot Nothing
-                                       End Function, 30000))
-        Thread.Sleep(1000)
-        Dim info = Process.Start(New ProcessStartInfo("pdfinfo", """" & pdf & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd()
-        File.Delete(pdf)
+        Dim info = PdfPrinter.NextJob(before)
         Assert.Matches("Pages: +1\n", info)
     End Sub
 End Class

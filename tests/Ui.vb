@@ -196,11 +196,24 @@ Public Module Ui
         WaitFor(Function() False, milliseconds)
     End Sub
 
-    ''' <summary>A key typed into <paramref name="target"/>.</summary>
-    Public Sub Key(target As Control, c As Char)
-        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New KeyPressEventArgs(c)})
+    ''' <summary>Raises an event of a control or tool strip item through its On... method, as a user's action does.</summary>
+    Public Sub Raise(target As Object, method As String, args As EventArgs)
+        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
         Application.DoEvents()
     End Sub
+
+    ''' <summary>A key typed into <paramref name="target"/>.</summary>
+    Public Sub Key(target As Control, c As Char)
+        Raise(target, "OnKeyPress", New KeyPressEventArgs(c))
+    End Sub
+
+    ''' <summary>Opens the main window the way mdlMain.Main does and waits until the list holds <paramref name="count"/> files.</summary>
+    Public Function OpenMain(count As Integer) As frmMain
+        Dim main As New frmMain
+        main.Show()
+        Assert.True(WaitFor(Function() main.lvwView.Items.Count = count AndAlso main.GetFileWatcher().EnableRaisingEvents))
+        Return main
+    End Function
 
     Public Sub Click(item As ToolStripItem)
         item.PerformClick()
@@ -288,5 +301,27 @@ Public Module Stubs
                        Return True
                    End Function)
         Return line
+    End Function
+End Module
+
+''' <summary>CUPS's PDF printer, which writes each job it is sent into ~/PDF.</summary>
+Public Module PdfPrinter
+    Private ReadOnly Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF")
+
+    Public Function Jobs() As String()
+        Return If(IO.Directory.Exists(Folder), IO.Directory.GetFiles(Folder), {})
+    End Function
+
+    ''' <summary>Waits for a job that is not among <paramref name="before"/>, and returns what pdfinfo says of it.</summary>
+    Public Function NextJob(before As String()) As String
+        Dim pdf As String = Nothing
+        Assert.True(SpinWait.SpinUntil(Function()
+                                           pdf = Jobs().Except(before).FirstOrDefault()
+                                           Return pdf IsNot Nothing
+                                       End Function, 30000))
+        Thread.Sleep(1000)
+        Dim info = Process.Start(New ProcessStartInfo("pdfinfo", """" & pdf & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd()
+        IO.File.Delete(pdf)
+        Return info
     End Function
 End Module
