@@ -14,11 +14,11 @@ Public Class EditorTests
         folder.Dispose()
     End Sub
 
-    Friend Shared Function PhotoLine(Optional name As String = "PHOTO") As String
+    Friend Shared Function PhotoLine() As String
         Using picture As New Bitmap(40, 30), stream As New MemoryStream
             Graphics.FromImage(picture).Clear(Color.Red)
             picture.Save(stream, Imaging.ImageFormat.Png)
-            Return name & ";ENCODING=b;TYPE=PNG:" & Convert.ToBase64String(stream.ToArray())
+            Return "PHOTO;ENCODING=b;TYPE=PNG:" & Convert.ToBase64String(stream.ToArray())
         End Using
     End Function
 

@@ -360,18 +360,10 @@ Public Class MainWindowTests
         End Try
     End Sub
 
-    Private Shared Function PhotoLine() As String
-        Using picture As New Bitmap(40, 30), stream As New MemoryStream
-            Graphics.FromImage(picture).Clear(Color.Red)
-            picture.Save(stream, Imaging.ImageFormat.Png)
-            Return "PHOTO;ENCODING=b;TYPE=PNG:" & Convert.ToBase64String(stream.ToArray())
-        End Using
-    End Function
-
     <Fact>
     Public Sub ImagePreviewShowsThePhotoOfTheSelectedCard()
         ThreeFiles()
-        folder.Card("pia.vcf", "BEGIN:VCARD", "VERSION:3.0", "FN:Pia", PhotoLine(), "END:VCARD")
+        folder.Card("pia.vcf", "BEGIN:VCARD", "VERSION:3.0", "FN:Pia", EditorTests.PhotoLine(), "END:VCARD")
         Ui.Run(Sub()
                    Dim main = Ui.OpenMain(4)
                    Dim preview = Application.OpenForms.OfType(Of frmImagePreview)().FirstOrDefault()
