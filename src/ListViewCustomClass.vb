@@ -190,7 +190,7 @@ Public Class ListViewSort
             Me.Invoke(d, Nothing)
         Else
             While helpHidden.Count > 0
-                HideColumn(helpHidden(0), True)
+                HideColumn(helpHidden(0), False)
                 helpHidden.Remove(helpHidden(0))
             End While
             Me.duringBeginUpdateColumns = False

@@ -411,7 +411,9 @@ Partial Public Class frmMain
             ' the first full load.
             GetFileWatcher().Path = Options.workFolder.FullName
 
-            RefreshData()
+            ' Started once Load has returned: under Mono, Load runs while the window is still being
+            ' created, and until then InvokeRequired is False on the loading thread.
+            BeginInvoke(New MethodInvoker(AddressOf RefreshData))
         Catch ex As Exception
             MessageBox(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.None)
         End Try
@@ -549,7 +551,7 @@ Partial Public Class frmMain
                             Catch ex As Exception
                                 MessageBox(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                             End Try
-                        ElseIf droppedFile.FullName <> Options.workFolder.FullName & "\" & droppedFile.Name AndAlso MessageBox("The file {0} already exists. Do you want to replace it?", "Confirm", MessageBoxButtons.YesNo, MessageBoxIcon.Question, Options.workFolder.FullName & "\" & droppedFile.Name) = DialogResult.Yes Then
+                        ElseIf droppedFile.FullName <> Path.Combine(Options.workFolder.FullName, droppedFile.Name) AndAlso MessageBox("The file {0} already exists. Do you want to replace it?", "Confirm", MessageBoxButtons.YesNo, MessageBoxIcon.Question, Options.workFolder.FullName & "\" & droppedFile.Name) = DialogResult.Yes Then
                             ' Errors are reported one file at a time, and the remaining files are
                             ' still imported.
                             Try

@@ -114,6 +114,15 @@ Public Class MainWindowTests
                    clickColumn(0)
                    Assert.Equal({"multi", "hans", "bad"}, names())
                    Assert.Equal(SortOrder.Descending, main.lvwView.SortOrder)
+
+                   ' A hidden column shown after the watcher added a row and the list was reloaded keeps its width.
+                   folder.Card("new.vcf", "BEGIN:VCARD", "VERSION:3.0", "FN:New", "END:VCARD")
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 4))
+                   main.txtFilter.Text = "n"
+                   Ui.Click(main.ToolStripFilter)
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 1))
+                   Ui.Click(main.fileCol4)
+                   Assert.True(main.lvwView.Columns.Cast(Of ColumnHeader).Single(Function(c) c.Text = "Fax").Width > 0)
                End Sub)
     End Sub
 
@@ -134,6 +143,9 @@ Public Class MainWindowTests
                        Ui.Click(main.CopyToolStripMenuItem)
                        Dim copied = CType(Clipboard.GetDataObject().GetData(DataFormats.FileDrop), String())
                        Assert.Equal({"hans.vcf", "multi.vcf"}, copied.Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+                       ' Pasted back into their own folder, the files are left as they are.
+                       Ui.Click(main.mnuPaste)
+                       Assert.Equal(2, folder.Read("multi.vcf").vCardCollection.Count)
 
                        Dim data As New DataObject
                        data.SetData(DataFormats.FileDrop, True, {anna, note})
