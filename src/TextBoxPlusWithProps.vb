@@ -445,7 +445,7 @@ Public Class TextBoxPlusWithProps
             Else
                 If Not Text = "" Then
                     Dim MyUrl As String = ""
-                    If Text.IndexOf("://") <> -1 Then MyUrl = "http://"
+                    If Text.IndexOf("://") = -1 Then MyUrl = "http://"
                     If Not Tag Is Nothing AndAlso TypeOf Tag Is vItem Then
                         Dim vItem As vItem = DirectCast(Tag, vItem)
                         If vItem.type = Types.URL Then

@@ -408,7 +408,7 @@ Public Class EditorTests
         Dim sound = Convert.ToBase64String(New Byte() {73, 68, 51, 4, 0, 0})
         Dim agent = "AGENT:BEGIN:VCARD\nVERSION:3.0\nN:Smith;Agent;;;\nFN:Agent Smith\nEND:VCARD"
         folder.Card("links.vcf", "BEGIN:VCARD", "VERSION:3.0", "N:Link;Lena;;;", "FN:Lena Link", "TEL:callto:skype:lena.link",
-                    "URL:www.example.org", "ADR:;;Via Roma 1;Milano;;20100;Italia", agent, "SOUND;TYPE=MP3;ENCODING=b:" & sound, "END:VCARD")
+                    "URL:www.example.org", "URL:https://four.example.org", "ADR:;;Via Roma 1;Milano;;20100;Italia", agent, "SOUND;TYPE=MP3;ENCODING=b:" & sound, "END:VCARD")
         Dim skype = Path.Combine(Stubs.Folder, "skype")
         Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Skype\Phone")
             key.SetValue("SkypePath", skype)
@@ -423,6 +423,8 @@ Public Class EditorTests
 
                        buttonBeside("www.example.org").PerformClick()
                        Assert.Equal("browser http://www.example.org", Stubs.NextLine())
+                       buttonBeside("https://four.example.org").PerformClick()
+                       Assert.Equal("browser https://four.example.org", Stubs.NextLine())
                        buttonBeside("callto:skype:lena.link").PerformClick()
                        Assert.Equal("skype /c::LENA.LINK", Stubs.NextLine())
                        Dim address = editor.pnlClient.Controls.OfType(Of TextBoxPlusWithProps).Single(Function(b) CType(b.Tag, vItem).type = Types.ADR)

@@ -69,6 +69,16 @@ Public Class vCardDALTests
     End Sub
 
     <Fact>
+    Public Sub Version4PhotosAreDataOrLinks()
+        Dim s As New vCardStream(Card("v4photo.vcf", "BEGIN:VCARD", "VERSION:4.0", "FN:Pia", "PHOTO:data:image/png;base64," & Photo,
+                                      "LOGO:http://example.org/logo.png", "END:VCARD"))
+        Dim photoItem = s.vCardCollection(0).Getitem(Types.PHOTO)
+        Assert.Equal(ValueLocations.InLine, photoItem.valuelocation)
+        Assert.Equal(Convert.FromBase64String(Photo), photoItem.GetByteValue())
+        Assert.Equal(ValueLocations.URI, s.vCardCollection(0).Getitem(Types.LOGO).valuelocation)
+    End Sub
+
+    <Fact>
     Public Sub FaultyFilesGiveTheirErrors()
         Dim text As New vCardStream(Card("text.vcf", "just some text", "nothing else"))
         Assert.Equal(0, text.vCardCollection.Count)
@@ -183,7 +193,7 @@ Public Class vCardDALTests
     Private Function ExportFolder() As vCardStream()
         Dim a = Card("a.vcf", "BEGIN:VCARD", "VERSION:3.0", "N:Doe;John;;;", "FN:John Doe", "TEL;TYPE=WORK:111",
                      "TEL;TYPE=CELL:222", "EMAIL:john@example.org", "ADR;TYPE=HOME:;;Main St 1;Town;;12345;Land", "END:VCARD")
-        Dim b = Card("b.vcf", "BEGIN:VCARD", "VERSION:3.0", "N:Roe;Jane;;;", "FN:Jane Roe", "TEL;TYPE=HOME:333", "END:VCARD")
+        Dim b = Card("b.vcf", "BEGIN:VCARD", "VERSION:4.0", "N:Roe;Jane;;;", "FN:Jane Roe", "TEL;TYPE=home:333", "TEL;TYPE=cell:444", "END:VCARD")
         Dim m = Card("m.vcf", "BEGIN:VCARD", "VERSION:3.0", "FN:One", "END:VCARD", "BEGIN:VCARD", "VERSION:3.0", "FN:Two", "END:VCARD")
         Return {New vCardStream(a), New vCardStream(b), New vCardStream(m)}
     End Function
@@ -201,7 +211,7 @@ Public Class vCardDALTests
         Assert.Equal(3, lines.Length)
         Assert.Equal(9, lines(0).Split(ControlChars.Tab).Length)
         Assert.Equal("John Doe" & vbTab & "222" & vbTab & vbTab & vbTab & "Main St 1" & vbTab & "Town" & vbTab & vbTab & "12345" & vbTab & "Land", lines(1))
-        Assert.StartsWith("Jane Roe" & vbTab & vbTab, lines(2))
+        Assert.StartsWith("Jane Roe" & vbTab & "444" & vbTab, lines(2))
     End Sub
 
     <Fact>

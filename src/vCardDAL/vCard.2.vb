@@ -165,10 +165,11 @@ Public Class vCard
                 Else
                     l = str.Substring(0, found).ToUpper.IndexOf("BASE64")
                     Dim l2 As Integer
-                    ' Version-4 PHOTO and LOGO may carry the encoding after the first colon, so
-                    ' the search is widened to everything before the last colon.
+                    ' Version-4 PHOTO and LOGO may carry the encoding after the first colon, as
+                    ' a data URI does, so the search is widened to everything before the first
+                    ' comma of the value.
                     If vCardVersion = 4 AndAlso (str.StartsWith("PHOTO") Or str.StartsWith("LOGO")) Then
-                        Dim n As Integer = str.LastIndexOf(":")
+                        Dim n As Integer = str.IndexOf(",", found)
                         If n <> -1 Then
                             l = str.Substring(0, n).ToUpper.IndexOf("BASE64")
                         End If

@@ -58,11 +58,12 @@ Namespace vCardDAL
                     FormattedName = CType(iitem.Value, String)
                 ElseIf iitem.type = Types.TEL Then
                     ' Telephone takes the first TEL of any type. Each typed field keeps the first
-                    ' TEL carrying that type, so one WORK;PREF entry fills both fields.
+                    ' TEL carrying that type in either the older or the vCard 4 form, so one
+                    ' WORK;PREF entry fills both fields.
                     If Telephone = "" Then Telephone = CType(iitem.Value, String)
-                    If TELWORK = "" AndAlso iitem.props.IndexOf(TelTypes.WORK) <> -1 Then TELWORK = CType(iitem.Value, String)  'TEL;WORK;VOICE
-                    If TELHOME = "" AndAlso iitem.props.IndexOf(TelTypes.HOME) <> -1 Then TELHOME = CType(iitem.Value, String)
-                    If TELCELL = "" AndAlso iitem.props.IndexOf(TelTypes.CELL) <> -1 Then TELCELL = CType(iitem.Value, String)
+                    If TELWORK = "" AndAlso (iitem.props.IndexOf(TelTypes.WORK) <> -1 Or iitem.props.IndexOf(TelTypesVCard4.WORK) <> -1) Then TELWORK = CType(iitem.Value, String)  'TEL;WORK;VOICE
+                    If TELHOME = "" AndAlso (iitem.props.IndexOf(TelTypes.HOME) <> -1 Or iitem.props.IndexOf(TelTypesVCard4.HOME) <> -1) Then TELHOME = CType(iitem.Value, String)
+                    If TELCELL = "" AndAlso (iitem.props.IndexOf(TelTypes.CELL) <> -1 Or iitem.props.IndexOf(TelTypesVCard4.CELL) <> -1) Then TELCELL = CType(iitem.Value, String)
                     If TELPREF = "" AndAlso iitem.props.IndexOf(TelTypes.PREF) <> -1 Then TELPREF = CType(iitem.Value, String)
                 ElseIf iitem.type = Types.EMAIL Then
                     If EMAIL = "" Then EMAIL = CType(iitem.Value, String)
