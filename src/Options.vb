@@ -99,6 +99,7 @@ Public Class Options
     Options.KeepCustomUpperCase = CBool(key.GetValue("KeepCustomUpperCase", True))
     Options.AddNewLineToImages = CBool(key.GetValue("AddNewLineToImages", False))
     Options.Custom = key.GetValue("Custom", "ALIAS")
+    key.Close()
   End Sub
 
   ''' <summary>
@@ -168,6 +169,7 @@ Public Class Options
       key.SetValue("AltColumn" & i & "Visible", Options.ColumnsVisible(i))
     Next
     key.SetValue("Custom", Options.Custom)
+    key.Close()
   End Sub
 
   Public Shared Sub GetWindowProps(ByRef frm As frmMain)

@@ -69,6 +69,16 @@ Public Class vCardDALTests
     End Sub
 
     <Fact>
+    Public Sub EscapedAndQuotedPrintableValuesAreDecoded()
+        Dim s As New vCardStream(Card("escapes.vcf", "BEGIN:VCARD", "VERSION:2.1", "FN:Quinn",
+            "PHOTO;ENCODING=QUOTED-PRINTABLE:=41=42=", "=43", "LOGO;ENCODING=QUOTED-PRINTABLE:=41=4", "END:VCARD",
+            "BEGIN:VCARD", "VERSION:4.0", "FN:Vera", "NOTE:one\ntwo\, three", "END:VCARD"))
+        Assert.Equal(New Byte() {&H41, &H42, &H43}, s.vCardCollection(0).Getitem(Types.PHOTO).GetByteValue())
+        Assert.Equal(New Byte() {&H41}, s.vCardCollection(0).Getitem(Types.LOGO).GetByteValue())
+        Assert.Equal("one" & vbCrLf & "two, three", s.vCardCollection(1).Getitem(Types.NOTE).GetStringValue())
+    End Sub
+
+    <Fact>
     Public Sub Version4PhotosAreDataOrLinks()
         Dim s As New vCardStream(Card("v4photo.vcf", "BEGIN:VCARD", "VERSION:4.0", "FN:Pia", "PHOTO:data:image/png;base64," & Photo,
                                       "LOGO:http://example.org/logo.png", "END:VCARD"))
@@ -122,6 +132,16 @@ Public Class vCardDALTests
         Assert.Equal("Öl", again.vCardCollection(0).Getitem(Types.N).GetValue(0))
         Assert.Equal("Zoë", again.vCardCollection(1).GetFN())
         Assert.Contains("N;CHARSET=UTF-8;ENCODING=QUOTED-PRINTABLE:=C3=96l;Hans", IO.File.ReadAllText(s.FileInfo.FullName, Latin1))
+
+        Dim other As New vCardStream(Card("other.vcf", "BEGIN:VCARD", "VERSION:2.1", "FN;CHARSET=WINDOWS-1250;ENCODING=QUOTED-PRINTABLE:=A3=F3d=9F",
+                                          "X-SKYPE:old.name", "END:VCARD"))
+        Assert.Equal("Łódź", other.GetFN())
+        other.vCardCollection(0).Getitem(Types.FN).setvalue("Łódź Nowa", 0)
+        other.vCardCollection(0).vitems.Cast(Of vItem).First(Function(i) i.type = Types.X).setvalue("new.name", 0)
+        other.Save()
+        Assert.Contains("X-SKYPE:new.name", IO.File.ReadAllText(other.FileInfo.FullName, Latin1))
+        Dim reread As New vCardStream(other.FileInfo.FullName)
+        Assert.Equal("Łódź Nowa", reread.GetFN())
     End Sub
 
     Private Function Messy() As vCard
@@ -166,7 +186,7 @@ Public Class vCardDALTests
         Assert.Equal(1, c.vitems.Cast(Of vItem).Count(Function(i) i.type = Types.FN))
 
         Dim rev As String = c.UpdateREV()
-        Assert.Equal(Format(Now, "yyyyMMddTHHmm") & ":", rev)
+        Assert.Equal(Format(Now, "yyyyMMddTHHmm"), rev)
         Assert.Equal(rev, c.Getitem(Types.REV).GetValue(0))
     End Sub
 

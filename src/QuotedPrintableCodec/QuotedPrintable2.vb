@@ -79,8 +79,8 @@ Namespace Global.QuotedPrintableCodec
 			Return result.ToString()
 		End Function
 		Private Shared Function TRIMLASTBYTE(ByRef buf As Byte(), i As Int32) As Byte()
-			' ReDim takes an upper bound, so the array keeps i + 1 elements.
-			ReDim Preserve buf(i)
+			' ReDim takes an upper bound, so the array keeps the i decoded bytes.
+			ReDim Preserve buf(i - 1)
 			Return buf
 		End Function
 		Public Shared Function QuotedPrintableDecode(s As String) As Byte()
@@ -110,10 +110,10 @@ Namespace Global.QuotedPrintableCodec
 					End While
 
 					' soft line removal
-					If p < s.Length AndAlso s(p + 1) = (ChrW(&HD) & ChrW(&HA)) Then
+					If p < s.Length AndAlso s(p) = ChrW(&HD) Then
 						p += 1
 						If p < s.Length Then
-							Dim c As Char = s(p + 1)
+							Dim c As Char = s(p)
 						End If
 						p += 1
 						Continue While
@@ -180,7 +180,7 @@ Namespace Global.QuotedPrintableCodec
 					' A decoded line feed gets a CR in front unless the text already ends in CR,
 					' so "=0A" yields CRLF.
 					If x = AscW(vbLf) Then
-						If result.Length - 1 > 0 Then
+						If result.Length > 0 Then
 							If result(result.Length - 1) <> ChrW(&HD) Then result.Append(ChrW(&HD))
 						Else
 							result.Append(ChrW(&HD))

@@ -361,7 +361,7 @@ Public Class vCard
 
             If s.Contains("T") Then
                 s = Format(nd, "yyyyMMddTHHmmZ")
-                s = s.Replace("Z", ":")
+                s = s.Replace("Z", "")
             Else
                 s = Format(nd, "yyyyMMdd")
             End If

@@ -34,9 +34,9 @@ Public Class vCardStream
    Sub Save()
       'Save Stream to FileInfo
       Try
-         Dim SW As New IO.StreamWriter(FileInfo.FullName, False, Encoding)
-         SW.Write(ToString())
-         SW.Close()
+         Using SW As New IO.StreamWriter(FileInfo.FullName, False, Encoding)
+            SW.Write(ToString())
+         End Using
       Catch ex As UnauthorizedAccessException
          Throw New Exception("Access denied: " & FileInfo.FullName & Environment.NewLine & "Maybe you tried to save an ""ITEM"" that doesn't exist yet. (try ""Export ...Contact as..."")")
 
@@ -48,9 +48,9 @@ Public Class vCardStream
    Sub SaveAs(ByVal FileName As String)
       'Save Stream to other Filename
       Try
-         Dim SW As New IO.StreamWriter(FileName, False, Encoding)
-         SW.Write(ToString())
-         SW.Close()
+         Using SW As New IO.StreamWriter(FileName, False, Encoding)
+            SW.Write(ToString())
+         End Using
       Catch ex As Exception
          Throw New Exception("Can't save multiple Collection within one file" & Environment.NewLine & ex.Message)
       End Try
@@ -59,9 +59,9 @@ Public Class vCardStream
    Sub SaveAs(ByVal FileName As String, ByVal Index As Integer)
       'Save Stream to other Filename
       Try
-         Dim SW As New IO.StreamWriter(FileName, False, Encoding)
-         SW.Write(vCardCollection(Index).ToString())
-         SW.Close()
+         Using SW As New IO.StreamWriter(FileName, False, Encoding)
+            SW.Write(vCardCollection(Index).ToString())
+         End Using
       Catch ex As Exception
          Throw New Exception("Can't save parts of collection to a file" & Environment.NewLine & ex.Message)
       End Try
@@ -72,13 +72,13 @@ Public Class vCardStream
       Try
          ' The file is rewritten with every card except Index. The in-memory collection keeps all
          ' cards. An out-of-range Index rewrites every card.
-         Dim SW As New IO.StreamWriter(FileInfo.FullName, False, Encoding)
-         For i As Integer = 0 To vCardCollection.Count - 1
-            If i <> Index Then
-               SW.Write(vCardCollection(i).ToString)
-            End If
-         Next
-         SW.Close()
+         Using SW As New IO.StreamWriter(FileInfo.FullName, False, Encoding)
+            For i As Integer = 0 To vCardCollection.Count - 1
+               If i <> Index Then
+                  SW.Write(vCardCollection(i).ToString)
+               End If
+            Next
+         End Using
       Catch ex As UnauthorizedAccessException
          Throw New Exception("Access denied: " & FileInfo.FullName & Environment.NewLine & "Maybe you tried to save an ""ITEM"" that doesn't exist yet. (try ""Export ...Contact as..."")")
 

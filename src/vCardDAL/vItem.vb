@@ -168,13 +168,13 @@ Public Class vItem
         ' [ 1078946 ]
         If group Then sb.Append(groupP + ".")
         sb.Append(type.ToString)
-        If type.ToString = Types.X.ToString Then sb.Append(":" + displaylabel)
+        If type.ToString = Types.X.ToString Then sb.Append("-" + displaylabel)
 
         ' CHARSET=UTF-8 is written only below version 4, and on version 3 only when
         ' UTF8ByDefaultOnVersion3 is False.
         Select Case charset
             Case CharSet.UTF7 : sb.Append(";CHARSET=UTF-7")
-            Case CharSet.Windows1250 : sb.Append(";CHARSET=Windows1250")
+            Case CharSet.Windows1250 : sb.Append(";CHARSET=Windows-1250")
             Case CharSet.UTF8
                 If (Not UTF8ByDefaultOnVersion3) OrElse vCardVersion <> 3 Then
                     If vCardVersion < 4 Then
@@ -221,7 +221,7 @@ Public Class vItem
                 Case Encoding.QuotedPrintable
                     'case QuotedPrintable
                     str = values(x)
-                    If charset = CharSet.UTF8 Or charset = CharSet.UTF7 Then
+                    If charset = CharSet.UTF8 Or charset = CharSet.UTF7 Or charset = CharSet.Windows1250 Then
                         Dim encoderUTF8 As System.Text.Encoding = Nothing
                         If charset = CharSet.UTF8 Then
                             encoderUTF8 = System.Text.Encoding.UTF8
@@ -309,7 +309,7 @@ Public Class vItem
             Case Encoding.Normal
                 str = _strText.Substring(_ColonPos + 1)
                 If vCardVersion = 4 Then
-                    str = str.Replace("\n", "").Replace("\,", "")
+                    str = str.Replace("\,", ",")
                 Else ' [ 1098900 ]
                     str = str.Replace(ControlChars.NewLine, "").Replace("\;", ";")
                 End If
