@@ -101,19 +101,19 @@ Public Class frmAddFormattedName
                         Select Case SelectedIndex()
                             Case 0  ' Given name Middle name Last name
 
-                                NewFN = NewN.GetValue(0)
-
-                                If NewN.GetValue(1) <> "" Then
-
-                                    ' A separator is added only after text already present, so an
-                                    ' empty first part gives no leading separator.
-                                    NewFN &= IIf(NewFN = "", "", Resources2.StringLookup.GetString(53353439 << 2 Xor 213412634)) & NewN.GetValue(1)
-
-                                End If
+                                NewFN = NewN.GetValue(1)
 
                                 If NewN.GetValue(2) <> "" Then
 
-                                    NewFN &= IIf(NewFN = "", "", Resources2.StringLookup.GetString(391816856 Xor 391815934)) & NewN.GetValue(2)
+                                    ' A separator is added only after text already present, so an
+                                    ' empty first part gives no leading separator.
+                                    NewFN &= IIf(NewFN = "", "", Resources2.StringLookup.GetString(53353439 << 2 Xor 213412634)) & NewN.GetValue(2)
+
+                                End If
+
+                                If NewN.GetValue(0) <> "" Then
+
+                                    NewFN &= IIf(NewFN = "", "", Resources2.StringLookup.GetString(391816856 Xor 391815934)) & NewN.GetValue(0)
 
                                 End If
 
@@ -123,7 +123,7 @@ Public Class frmAddFormattedName
 
                                 If NewN.GetValue(1) <> "" Then
 
-                                    NewFN &= Resources2.StringLookup.GetString(242111835 << 4 Xor -421182690) & NewN.GetValue(1)
+                                    NewFN &= IIf(NewFN = "", "", Resources2.StringLookup.GetString(242111835 << 4 Xor -421182690)) & NewN.GetValue(1)
 
                                 End If
 
@@ -141,17 +141,17 @@ Public Class frmAddFormattedName
 
                             Case 2  ' Last name, Given name Middle name
 
-                                NewFN = NewN.GetValue(1)
+                                NewFN = NewN.GetValue(0)
 
-                                If NewN.GetValue(2) <> "" Then
+                                If NewN.GetValue(1) <> "" Then
 
-                                    NewFN &= IIf(NewFN = "", "", Resources2.StringLookup.GetString(-946141037 Xor -946139915)) & NewN.GetValue(2)
+                                    NewFN &= IIf(NewFN = "", "", Resources2.StringLookup.GetString(-946141037 Xor -946139915)) & NewN.GetValue(1)
 
                                 End If
 
-                                If NewN.GetValue(0) <> "" Then
+                                If NewN.GetValue(2) <> "" Then
 
-                                    NewFN &= IIf(NewFN = "", "", Resources2.StringLookup.GetString(-1178975258 Xor -1178974336)) & NewN.GetValue(0)
+                                    NewFN &= IIf(NewFN = "", "", Resources2.StringLookup.GetString(-1178975258 Xor -1178974336)) & NewN.GetValue(2)
 
                                 End If
 
@@ -207,7 +207,7 @@ Public Class frmAddFormattedName
         ' Copied on the UI thread so the worker never reads the checkbox.
         overwrite = chkOverwrite.Checked
 
-        backgroundWorker.RunWorkerAsync()
+        If Not backgroundWorker.IsBusy Then backgroundWorker.RunWorkerAsync()
 
     End Sub
 
@@ -251,6 +251,7 @@ Public Class frmAddFormattedName
     Private Sub backgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles backgroundWorker.RunWorkerCompleted
 
         EnableDisableControls(True)
+        If e.Error IsNot Nothing Then MessageBox(e.Error.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
     End Sub
 End Class

@@ -59,7 +59,7 @@ Public Class frmAddPhonePref
                             ' A number is only prefixed if it doesn't already start with
                             ' txtNoPrefix's text, so running the add twice with the same text in
                             ' both boxes doesn't double the prefix.
-                            If Not (vcs(n).vCardCollection(i).vitems(j).GetStringValue.StartsWith(txtNoPrefix.Text)) AndAlso rdoAdd.Checked Then
+                            If Not (txtNoPrefix.Text <> "" AndAlso vcs(n).vCardCollection(i).vitems(j).GetStringValue.StartsWith(txtNoPrefix.Text)) AndAlso rdoAdd.Checked Then
                                 vcs(n).vCardCollection(i).vitems(j).setvalue(txtAddPrefix.Text & vcs(n).vCardCollection(i).vitems(j).GetStringValue, 0)
                                 SaveNeeded = True
                             ElseIf rdoRem.Checked AndAlso vcs(n).vCardCollection(i).vitems(j).GetStringValue.StartsWith(txtAddPrefix.Text) Then
@@ -139,6 +139,7 @@ Public Class frmAddPhonePref
         ' Enabling every control also re-enables txtNoPrefix, so this puts back its disabled state
         ' while remove mode is chosen.
         rdoCountry_CheckedChanged(Me, Nothing)
+        If e.Error IsNot Nothing Then MessageBox(e.Error.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
 #End Region

@@ -38,6 +38,7 @@ Public Class frmFindDuplicates
             lvwView.BackColor = lblIntro.BackColor
             lvwView.Refresh()
             Dim _sourceGraphics As Graphics = Me.CreateGraphics()
+            If picView.Image IsNot Nothing Then picView.Image.Dispose()
             ' picView has the same location and size as lvwView. The bitmap of the list is
             ' shown in its place while the list is hidden during work.
             picView.Image = New Bitmap(lvwView.Size.Width, lvwView.Size.Height, _sourceGraphics)
@@ -49,6 +50,8 @@ Public Class frmFindDuplicates
             'release Handels
             _sourceGraphics.ReleaseHdc(TargetDC)
             _destGraphics.ReleaseHdc(SourceDC)
+            _sourceGraphics.Dispose()
+            _destGraphics.Dispose()
             ' Hiding the list stops it repainting while the worker adds or removes rows.
             lvwView.Visible = False
         End If
@@ -87,7 +90,7 @@ Public Class frmFindDuplicates
         ' Scans the rows after row 0 and stops at the first one with a different file pair.
         ' Other rows of the same group already matched their own secondary property, so that
         ' property is not copied again.
-        Do While elementCounter < lvwView.Items.Count - 1
+        Do While elementCounter < lvwView.Items.Count
             'get current join
             Dim curItem As myListViewItem = GetItem(elementCounter)
             If curItem.PrimaryStream.FileInfo.FullName = firstItem.PrimaryStream.FileInfo.FullName AndAlso curItem.SecondaryStream.FileInfo.FullName = firstItem.SecondaryStream.FileInfo.FullName Then
@@ -153,10 +156,8 @@ Public Class frmFindDuplicates
                                 ElseIf chkTEL.Checked AndAlso Ta.type = Types.TEL AndAlso item.type = Types.TEL Then
                                     ' Phone numbers are compared after trimming, upper-casing
                                     ' and removing spaces, parentheses, hyphens and the "+341"
-                                    ' / "341" sequences. "+341" is replaced first so its plus
-                                    ' sign goes too. For example, "(555) 12-34" becomes
-                                    ' "5551234".
-                                    If Ta.GetValue(0).Trim.ToUpper.Replace(" ", "").Replace(")", "").Replace("(", "").Replace("+341", "").Replace("341", "").Replace("-", "") = item.GetValue(0).Trim.ToUpper.Replace(" ", "").Replace(")", "").Replace("(", "").Replace("+341", "").Replace("341", "").Replace("-", "") Then
+                                    ' sequence. For example, "(555) 12-34" becomes "5551234".
+                                    If Ta.GetValue(0).Trim.ToUpper.Replace(" ", "").Replace(")", "").Replace("(", "").Replace("+341", "").Replace("-", "") = item.GetValue(0).Trim.ToUpper.Replace(" ", "").Replace(")", "").Replace("(", "").Replace("+341", "").Replace("-", "") Then
                                         added = True
                                     End If
                                 ElseIf chkAddress.Checked AndAlso Ta.type = Types.ADR AndAlso item.type = Types.ADR Then
@@ -248,7 +249,7 @@ Public Class frmFindDuplicates
                                     sitem.type = Types.TEL AndAlso _
                                     fitem.GetValue(0) <> "" AndAlso _
                                     sitem.GetValue(0) <> "" AndAlso _
-                                    fitem.GetValue(0).Trim.ToUpper.Replace(" ", "").Replace(")", "").Replace("(", "").Replace("+341", "").Replace("341", "").Replace("-", "") = sitem.GetValue(0).Trim.ToUpper.Replace(" ", "").Replace(")", "").Replace("(", "").Replace("+341", "").Replace("341", "").Replace("-", "") Then
+                                    fitem.GetValue(0).Trim.ToUpper.Replace(" ", "").Replace(")", "").Replace("(", "").Replace("+341", "").Replace("-", "") = sitem.GetValue(0).Trim.ToUpper.Replace(" ", "").Replace(")", "").Replace("(", "").Replace("+341", "").Replace("-", "") Then
                                     'phone cleaned
                                     AddItem(vCardStreams(f), vCardStreams(s), i, j, fitem, sitem, "TEL")
                                 End If
@@ -412,6 +413,7 @@ Public Class frmFindDuplicates
         End If
         UnLockListView()
         EnableDisableControls(True)
+        If e.Error IsNot Nothing Then MessageBox(e.Error.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
     Private Sub backgroundWorkerAnalize_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles backgroundWorkerAnalize.DoWork

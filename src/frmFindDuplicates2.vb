@@ -37,6 +37,7 @@ Partial Public Class frmFindDuplicates2
             Me.lvwView.BackColor = Me.lblIntro.BackColor
             Me.lvwView.Refresh()
             Dim _g1 As System.Drawing.Graphics = Me.CreateGraphics()
+            If Me.picView.Image IsNot Nothing Then Me.picView.Image.Dispose()
             Me.picView.Image = New Bitmap(Me.lvwView.Size.Width, Me.lvwView.Size.Height, _g1)
             Dim _g2 As Graphics = System.Drawing.Graphics.FromImage(Me.picView.Image)
             Dim handle1 As IntPtr = _g1.GetHdc()
@@ -46,6 +47,8 @@ Partial Public Class frmFindDuplicates2
             BitBlt(handle2, 0, 0, Me.lvwView.Width, Me.lvwView.Height, handle1, Me.lvwView.Left, Me.lvwView.Top, 13369376)
             _g1.ReleaseHdc(handle1)
             _g2.ReleaseHdc(handle2)
+            _g1.Dispose()
+            _g2.Dispose()
             Me.lvwView.Visible = False
 
         End If
@@ -83,7 +86,7 @@ Partial Public Class frmFindDuplicates2
     Private Function IsDuplicated(ByVal itm As vItem) As Boolean
         Dim icount As Integer = 1
         Dim myitem As myListViewItem = Me.GetItem(0)
-        While icount < Me.lvwView.Items.Count - 1
+        While icount < Me.lvwView.Items.Count
             Dim myChildItem As myListViewItem = Me.GetItem(icount)
             If myChildItem.PrimaryStream.FileInfo.FullName = myitem.PrimaryStream.FileInfo.FullName AndAlso myChildItem.SecondaryStream.FileInfo.FullName = myitem.SecondaryStream.FileInfo.FullName Then
                 If itm Is myChildItem.bitem Then
@@ -248,6 +251,8 @@ Partial Public Class frmFindDuplicates2
     End Sub
 
     Private Sub MytemAdd(ByRef a As vCardOrganizer.vCardDAL.vCardStream, ByRef b As vCardOrganizer.vCardDAL.vCardStream, ByVal i As Integer, ByVal j As Integer, ByVal itmmain As vItem, ByVal itmdup As vItem, ByVal descr As String)
+        ' The source card itself, found again when its file lies in the scanned folder, is no duplicate.
+        If a.FileInfo.FullName = b.FileInfo.FullName AndAlso i = j Then Exit Sub
         Dim itm As New myListViewItem
         itm.PrimaryStream = a
         itm.aitem = itmmain
@@ -379,6 +384,7 @@ Partial Public Class frmFindDuplicates2
         End If
         Me.UnLockListView()
         Me.EnableDisableControls(True)
+        If e.Error IsNot Nothing Then MessageBox(e.Error.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
     End Sub
 

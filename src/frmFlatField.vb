@@ -163,7 +163,7 @@ Public Class frmFlatField
     Private Sub backgroundWorker_WorkCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles backgroundWorker.RunWorkerCompleted
 
         EnableDisableControls(True)
-
+        If e.Error IsNot Nothing Then MessageBox(e.Error.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
     End Sub
 End Class

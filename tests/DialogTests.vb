@@ -19,13 +19,15 @@ Public Class DialogTests
     End Function
 
     ''' <summary>Waits until the dialog's background worker has finished its run.</summary>
-    Private Shared Sub AwaitWorker(dialog As Form, field As String, start As Button)
+    Private Shared Sub AwaitWorker(dialog As Form, field As String, start As Button, Optional failing As Boolean = False)
         Dim worker = CType(dialog.GetType().GetField(field, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), System.ComponentModel.BackgroundWorker)
         Dim finished As System.ComponentModel.RunWorkerCompletedEventArgs = Nothing
         AddHandler worker.RunWorkerCompleted, Sub(o, e) finished = e
+        ' A run that fails shows its error in a message box.
+        If failing Then Ui.ExpectMessage()
         start.PerformClick()
         Assert.True(Ui.WaitFor(Function() finished IsNot Nothing, 60000))
-        Assert.Null(finished.Error)
+        Assert.Equal(failing, finished.Error IsNot Nothing)
     End Sub
 
     Private Sub People()
@@ -108,10 +110,12 @@ Public Class DialogTests
                        Ui.ExpectFile(Path.Combine(folder.Path, "anna.vcf"))
                        dup.btnvCardSource.PerformClick()
                        Assert.Equal(Path.Combine(folder.Path, "anna.vcf"), dup.txtvCardSource.Text)
+                       dup.NameCheckBox.Checked = True
+                       AwaitWorker(dup, "_backgroundWorkerAnalize", dup.btnStart)
+                       Assert.Equal({"anna.vcf - anne.vcf Name"}, dup.lvwView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text).ToArray())
                        Ui.ExpectDialog(Of FolderBrowserDialog)(Sub(d) d.SelectedPath = other)
                        dup.btnSelectFolder.PerformClick()
                        Assert.Equal(other, dup.txtWorkingFolder.Text)
-                       dup.NameCheckBox.Checked = True
                        dup.chkMAIL.Checked = True
                        AwaitWorker(dup, "_backgroundWorkerAnalize", dup.btnStart)
                        Assert.Equal({"anna.vcf - bert.vcf eMail", "anna.vcf - copy.vcf Name"}, dup.lvwView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text).OrderBy(Function(r) r).ToArray())
@@ -127,10 +131,10 @@ Public Class DialogTests
     End Sub
 
     ''' <summary>Opens a Tools dialog from its menu item, lets <paramref name="use"/> fill it, starts it and waits for its worker.</summary>
-    Private Shared Sub RunTool(Of T As Form)(item As ToolStripItem, use As Action(Of T))
+    Private Shared Sub RunTool(Of T As Form)(item As ToolStripItem, use As Action(Of T), Optional failing As Boolean = False)
         Ui.ExpectForm(Of T)(Sub(dialog)
                                 use(dialog)
-                                AwaitWorker(dialog, "_backgroundWorker", CType(GetType(T).GetProperty("btnStart", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), Button))
+                                AwaitWorker(dialog, "_backgroundWorker", CType(GetType(T).GetProperty("btnStart", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), Button), failing)
                                 dialog.Close()
                             End Sub)
         Ui.Click(item)
@@ -139,8 +143,9 @@ Public Class DialogTests
     <Fact>
     Public Sub AddFormattedNameBuildsFnFromN()
         People()
+        folder.Card("dora.vcf", "BEGIN:VCARD", "VERSION:3.0", "N:Delta;Dora;Dee;;", "END:VCARD")
         Ui.Run(Sub()
-                   Dim main = Ui.OpenMain(4)
+                   Dim main = Ui.OpenMain(5)
                    Dim carl = File.GetLastWriteTimeUtc(Path.Combine(folder.Path, "carl.vcf"))
                    RunTool(Of frmAddFormattedName)(main.AddFormattedNameToolStripMenuItem, Sub(d) d.lstFormat.SelectedIndex = 1)
                    Dim sep = Resources2.StringLookup.GetString(242111835 << 4 Xor -421182690)
@@ -151,6 +156,11 @@ Public Class DialogTests
                    RunTool(Of frmAddFormattedName)(main.AddFormattedNameToolStripMenuItem, Sub(d) d.chkOverwrite.Checked = True)
                    Assert.StartsWith("Alpha", folder.Read("anne.vcf").GetFN())
                    Assert.EndsWith("Anna", folder.Read("anne.vcf").GetFN())
+                   Dim space = Resources2.StringLookup.GetString(391816856 Xor 391815934)
+                   RunTool(Of frmAddFormattedName)(main.AddFormattedNameToolStripMenuItem, Sub(d) d.lstFormat.SelectedIndex = 0)
+                   Assert.Equal("Dora" & space & "Dee" & space & "Delta", folder.Read("dora.vcf").GetFN())
+                   RunTool(Of frmAddFormattedName)(main.AddFormattedNameToolStripMenuItem, Sub(d) d.lstFormat.SelectedIndex = 2)
+                   Assert.Equal("Delta" & space & "Dora" & space & "Dee", folder.Read("dora.vcf").GetFN())
                End Sub)
     End Sub
 
@@ -178,6 +188,45 @@ Public Class DialogTests
                    Assert.Equal({"0049 1"}, tels("carl.vcf"))
                    Assert.Equal({"+1 tel:+1-555"}, tels("bert.vcf"))
                    Assert.Equal({"+49 (30) 111-1"}, tels("anna.vcf"))
+                   RunTool(Of frmAddPhonePref)(main.AddPhonePrefixToolStripMenuItem,
+                                               Sub(d)
+                                                   d.rdoAdd.Checked = True
+                                                   d.txtAddPrefix.Text = "0"
+                                                   d.txtNoPrefix.Text = ""
+                                               End Sub)
+                   Assert.Equal({"0+49 (30) 111-1"}, tels("anna.vcf"))
+                   Assert.Equal({"00049 1"}, tels("carl.vcf"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ToolsShowWhyARunFailed()
+        People()
+        Ui.Run(Sub()
+                   Dim main = Ui.OpenMain(4)
+                   Directory.Move(folder.Path, folder.Path & ".away")
+                   Try
+                       RunTool(Of frmAddFormattedName)(main.AddFormattedNameToolStripMenuItem, Sub(d)
+                                                                                            End Sub, True)
+                       RunTool(Of frmAddPhonePref)(main.AddPhonePrefixToolStripMenuItem, Sub(d) d.rdoAdd.Checked = True, True)
+                       RunTool(Of frmRenameFormattedName)(main.RenameFormattedNameToolStripMenuItem, Sub(d)
+                                                                                                  End Sub, True)
+                       RunTool(Of frmFlatField)(main.FlatFieldToolStripMenuItem, Sub(d)
+                                                                              End Sub, True)
+                       Ui.Click(main.FindDuplicatesToolStripMenuItem)
+                       Dim dup = Shown(Of frmFindDuplicates)()
+                       dup.chkN.Checked = True
+                       AwaitWorker(dup, "_backgroundWorkerAnalize", dup.btnStart, True)
+                       main.GetType().GetMethod("OnFindDuplicatesPlusClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main, EventArgs.Empty})
+                       Dim dup2 = Shown(Of frmFindDuplicates2)()
+                       dup2.txtvCardSource.Text = Path.Combine(folder.Path & ".away", "anna.vcf")
+                       dup2.NameCheckBox.Checked = True
+                       AwaitWorker(dup2, "_backgroundWorkerAnalize", dup2.btnStart, True)
+                       Assert.Equal(6, Ui.Messages.Count)
+                       Assert.All(Ui.Messages, Sub(m) Assert.Contains(folder.Path, m))
+                   Finally
+                       Directory.Move(folder.Path & ".away", folder.Path)
+                   End Try
                End Sub)
     End Sub
 
