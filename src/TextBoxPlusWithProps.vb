@@ -294,6 +294,7 @@ Public Class TextBoxPlusWithProps
             ' Only the first button whose Tag equals the image index is removed.
             If Not MyGotoIco(i) Is Nothing AndAlso TypeOf MyGotoIco(i) Is Button AndAlso DirectCast(MyGotoIco(i), Button).Tag = ImageIndex Then
                 MyGotoIco(i).Parent = Nothing
+                MyGotoIco(i).Dispose()
                 MyGotoIco(i) = Nothing
                 OnParentChanged(New EventArgs)
                 Exit For
@@ -320,6 +321,7 @@ Public Class TextBoxPlusWithProps
         For i As Integer = 0 To UBound(MyGotoIco, 1)
             If Not MyGotoIco(i) Is Nothing AndAlso TypeOf MyGotoIco(i) Is PictureBox AndAlso DirectCast(MyGotoIco(i), PictureBox).Tag = ImageIndex Then
                 MyGotoIco(i).Parent = Nothing
+                MyGotoIco(i).Dispose()
                 MyGotoIco(i) = Nothing
                 OnParentChanged(New EventArgs)
                 Exit For
@@ -362,6 +364,7 @@ Public Class TextBoxPlusWithProps
                     ' Labels are matched by their original, unstripped string.
                     If Not MyGotoIco(i) Is Nothing AndAlso TypeOf MyGotoIco(i) Is Label AndAlso DirectCast(MyGotoIco(i), Label).Tag = DelString Then
                         MyGotoIco(i).Parent = Nothing
+                        DirectCast(MyGotoIco(i), Label).ContextMenuStrip.Dispose()
                         DirectCast(MyGotoIco(i), Label).Dispose()
                         MyGotoIco(i) = Nothing
                         OnParentChanged(New EventArgs)
@@ -378,9 +381,9 @@ Public Class TextBoxPlusWithProps
     Private Sub mnuCUSTOM_Click(sender As Object, e As EventArgs)
         Dim str As String = InputBox(GetStrValue(42), Text, "", -1, -1)
         If str <> "" Then
-            ' Replace is case-sensitive and runs before ToUpper, so only upper-case ITEM1., ITEM2.
-            ' and X- are removed, wherever they occur. Example: "Pager" is stored as "X-PAGER".
-            str = str.Replace("ITEM1.", String.Empty).Replace("ITEM2.", String.Empty).Replace("X-", String.Empty).ToUpper()
+            ' ToUpper runs first, so ITEM1., ITEM2. and X- are removed in any letter case, wherever
+            ' they occur. Example: "Pager" and "x-pager" are both stored as "X-PAGER".
+            str = str.ToUpper().Replace("ITEM1.", String.Empty).Replace("ITEM2.", String.Empty).Replace("X-", String.Empty)
             ' Input made only of those prefixes, such as "X-", is empty after stripping and adds
             ' nothing.
             If str <> "" Then
@@ -427,11 +430,11 @@ Public Class TextBoxPlusWithProps
 
                 Dim Adr6 As String = c.Text
 
-                ' Adr2 loses its spaces instead of being URL-encoded. Adr3 and Adr4 are joined
-                ' with commas, Adr5 follows with "+" (or ",+" after Adr4), and Adr6 follows with
-                ' "+". Example: Adr2 "Via Roma 1", Adr3 "Milano", Adr4 "", Adr5 "20100", Adr6
-                ' "Italia" give "ViaRoma1,Milano+20100+Italia".
-                Dim MyStr As String = Adr2.Replace(Space(1), String.Empty)
+                ' Adr2, like the others, is URL-encoded. Adr3 and Adr4 are joined with commas, Adr5
+                ' follows with "+" (or ",+" after Adr4), and Adr6 follows with "+". Example: Adr2
+                ' "Via Roma 1", Adr3 "Milano", Adr4 "", Adr5 "20100", Adr6 "Italia" give
+                ' "Via+Roma+1,Milano+20100+Italia".
+                Dim MyStr As String = System.Web.HttpUtility.UrlEncode(Adr2)
 
                 If Adr3 <> "" Then MyStr &= IIf(MyStr = "", "", ",") & System.Web.HttpUtility.UrlEncode(Adr3)
                 If Adr4 <> "" Then MyStr &= IIf(MyStr = "", "", ",") & System.Web.HttpUtility.UrlEncode(Adr4)

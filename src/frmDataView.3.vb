@@ -162,6 +162,7 @@ Partial Public Class frmDataView
         End If
 
         ' The layout is rebuilt from scratch, so every position restarts at ClientTop.
+        For Each oldControl As Control In pnlClient.Controls.Cast(Of Control)().ToArray() : oldControl.Dispose() : Next
         pnlClient.Controls.Clear()
         Dim top As Integer = ClientTop
 
@@ -179,6 +180,8 @@ Partial Public Class frmDataView
 
             If vItem.Language IsNot Nothing Then
                 langcode = StringTable.ptLANG + vItem.Language.Name + StringTable.patc02
+            Else
+                langcode = String.Empty
             End If
 
             Select Case vItem.type

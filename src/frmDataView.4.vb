@@ -109,17 +109,17 @@ Partial Public Class frmDataView
         ' the current path, and the file goes into Options.workFolder with a .vcf extension.
         If Text = GetStrValue(StringLookup.GetString((1389371503 - 67451077) Xor 1321913400)) Then
             Dim fileName As String = InputBox(GetStrValue(StringLookup.GetString(-674966637 Xor -674957253)), , vCardStream.GetFN)
-            ' An empty name, or declining to overwrite, returns True without writing, so callers
-            ' carry on and _isDirty stays set.
+            ' An empty name, or declining to overwrite, returns False without writing, so callers
+            ' stop and _isDirty stays set.
             If fileName <> "" Then
                 vCardStream.FileInfo = New IO.FileInfo(Options.workFolder.FullName & "\" & fileName & ".vcf")
                 If vCardStream.FileInfo.Exists Then
                     If MessageBox(StringLookup.GetString(1750220150 Xor 1750210212), StringLookup.GetString(1482402416 Xor 1482391834), MessageBoxButtons.YesNo, MessageBoxIcon.Warning, vCardStream.FileInfo.Name) = DialogResult.No Then
-                        Return True
+                        Return False
                     End If
                 End If
             Else
-                Return True
+                Return False
             End If
         Else
             If Not IO.File.Exists(vCardStream.FileInfo.FullName) Then
@@ -328,7 +328,11 @@ Partial Public Class frmDataView
         If GetSaveFileDialog().ShowDialog() = DialogResult.OK Then
             ' Passing vCardIndex writes only the current card; the open file and _isDirty are left
             ' as they are.
-            vCardStream.SaveAs(GetSaveFileDialog().FileName, vCardIndex)
+            Try
+                vCardStream.SaveAs(GetSaveFileDialog().FileName, vCardIndex)
+            Catch ex As Exception
+                MessageBox(ex.Message, StringLookup.GetString(-1022272167 Xor -1022266315), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
         End If
     End Sub
 
@@ -364,7 +368,7 @@ Partial Public Class frmDataView
             If MessageBox(StringLookup.GetString((863115295 << 5) Xor 1849895088), StringLookup.GetString(1198928206 Xor 1198922276), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                 If Not Save() Then Exit Sub
             Else
-                ReloadStream(False)
+                ReloadStream()
             End If
         End If
         ' The prompt shows and takes 1-based numbers, e.g. entering 3 selects index 2.

@@ -148,6 +148,7 @@ Partial Public Class frmDataView
             ' ToArray copies the bytes out before the stream is closed.
             strBase64 = Base64Codec.Base642.EncodeBase64(imgStream.ToArray())
             imgStream.Close()
+            imgPhoto.Dispose()
 
             If strBase64 <> "" Then
                 ' Version 4 cards use a different type and data separator than older versions.
@@ -200,6 +201,9 @@ Partial Public Class frmDataView
         sf.FormatFlags = StringFormatFlags.DirectionVertical
 
         e.Graphics.DrawString(Resources2.StringLookup.GetString(11990), fnt, br, rect, sf)
+        fnt.Dispose()
+        br.Dispose()
+        sf.Dispose()
 
     End Sub
 
@@ -241,6 +245,8 @@ Partial Public Class frmDataView
 
         Catch ex As Exception
             mdlMain.MessageBox(ex.Message & Resources2.StringLookup.GetString(1288) & ex.StackTrace, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            pgv.Dispose()
         End Try
 
     End Sub

@@ -127,6 +127,23 @@ Public Class EditorTests
                    Assert.Single(Ui.Messages)
                    Ui.Click(editor.ToolStripButtonPrev)
                    Assert.Equal("Bert Beta", fn())
+                   Dim shown = Box(editor, "Bert Beta")
+                   Ui.Click(editor.ToolStripButtonNext)
+                   Assert.True(shown.IsDisposed)
+
+                   ' Edits dropped before a jump that is cancelled are gone from the fields too,
+                   ' and the fields then edit the card as read again.
+                   Dim gina = Box(editor, "Gina Gamma")
+                   Type(gina, "Gina Typed")
+                   Leave(gina)
+                   Ui.ExpectMessage(DialogResult.No)
+                   Ui.ExpectInput("")
+                   Ui.Click(editor.mnuGoToIndex)
+                   Assert.Equal("Gina Gamma", fn())
+                   gina = Box(editor, "Gina Gamma")
+                   Type(gina, "Gina Again")
+                   Leave(gina)
+                   Assert.Equal("Gina Again", editor.vCardStream.vCardCollection(2).GetFN())
                End Sub)
     End Sub
 
@@ -140,6 +157,14 @@ Public Class EditorTests
                    Assert.Equal("2 of 3", editor.lblPos.Text)
                    Assert.Equal("needle here", editor.ActiveControl.Text)
                    Ui.Click(editor.ToolStripButtonSearch)
+                   Assert.Equal("2 of 3", editor.lblPos.Text)
+                   ' With Ctrl held the search goes on after the field it found last.
+                   Dim corner = editor.PointToScreen(Point.Empty)
+                   Process.Start("xdotool", "mousemove " & corner.X + 20 & " " & corner.Y + 20 & " keydown ctrl").WaitForExit()
+                   Assert.True(Ui.WaitFor(Function() Control.ModifierKeys = Keys.Control))
+                   Ui.Click(editor.ToolStripButtonSearch)
+                   Process.Start("xdotool", "keyup ctrl").WaitForExit()
+                   Assert.True(Ui.WaitFor(Function() Control.ModifierKeys = Keys.None))
                    Assert.Equal("3 of 3", editor.lblPos.Text)
                    Assert.Equal("another needle", editor.ActiveControl.Text)
                    editor.ToolStripTextSearch.Text = "haystack"
@@ -429,7 +454,7 @@ Public Class EditorTests
                        Assert.Equal("skype /c::LENA.LINK", Stubs.NextLine())
                        Dim address = editor.pnlClient.Controls.OfType(Of TextBoxPlusWithProps).Single(Function(b) CType(b.Tag, vItem).type = Types.ADR)
                        editor.pnlClient.Controls.OfType(Of Button).Single(Function(b) b.Top = address.Top).PerformClick()
-                       Assert.Equal("browser http://maps.google.com/maps?saddr=&daddr=ViaRoma1,Milano+20100+Italia", Stubs.NextLine())
+                       Assert.Equal("browser http://maps.google.com/maps?saddr=&daddr=Via+Roma+1,Milano+20100+Italia", Stubs.NextLine())
 
                        Dim label = Function(text As String) editor.pnlClient.Controls.OfType(Of LinkLabel).Single(Function(l) l.Text = text)
                        Dim click = Sub(l As LinkLabel) Ui.Raise(l, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(l.Links(0)))
