@@ -106,6 +106,7 @@ Public Class ListViewPrint
                 ' The image is loaded again from the path in Elem.Text on every call.
                 Dim img As Image = Image.FromFile(Elem.Text)
                 e.Graphics.DrawImage(img, r)
+                img.Dispose()
 
         End Select
 
@@ -268,6 +269,7 @@ Public Class ListViewPrint
         PWin.Document = Me.MyDoc
         PWin.WindowState = FormWindowState.Maximized
         PWin.ShowDialog()
+        PWin.Dispose()
     End Sub
 
     Public Sub PageSetup()

@@ -183,7 +183,7 @@ Partial Public Class frmMain
     Private Sub OnExportSelectedClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MergeToolStripMenuItem1.Click, ToolStripMenuItem11.Click
         ' Merging needs at least two selected cards.
         If lvwView.SelectedItems.Count < 2 Then
-            MessageBox(LoadResString(700), LoadResString(230), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox(LoadResString(231), LoadResString(230), MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
         End If
         Dim s As String = InputBox(GetStrValue(712))
@@ -200,16 +200,16 @@ Partial Public Class frmMain
                 End If
                 ' Append is False, so an existing file of that name is replaced rather than
                 ' extended.
-                Dim sw As New StreamWriter(s, False, vCardStream.Encoding)
-                Dim i As vCardStream
-                ' Same deselect-then-process pattern: every selected card is appended in selection
-                ' order to one file, and the list's selection is empty afterwards.
-                While lvwView.SelectedItems.Count <> 0
-                    i = lvwView.SelectedItems.Item(0).Tag
-                    lvwView.SelectedItems.Item(0).Selected = False
-                    sw.Write(i.ToString)
-                End While
-                sw.Close()
+                Using sw As New StreamWriter(s, False, vCardStream.Encoding)
+                    Dim i As vCardStream
+                    ' Same deselect-then-process pattern: every selected card is appended in
+                    ' selection order to one file, and the list's selection is empty afterwards.
+                    While lvwView.SelectedItems.Count <> 0
+                        i = lvwView.SelectedItems.Item(0).Tag
+                        lvwView.SelectedItems.Item(0).Selected = False
+                        sw.Write(i.ToString)
+                    End While
+                End Using
             Catch ex As Exception
                 MessageBox(ex.Message, LoadResString(320), MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try

@@ -51,9 +51,10 @@ Partial Public Class frmMain
                             FileName = Path.GetFileNameWithoutExtension(item.FileInfo.FullName) & " - " & CStr(vCardIndex)
                         End If
 
-                        ' Removes path separators, pipe, asterisk, quote and several control
-                        ' characters so the card's name can be used as a file name.
-                        FileName = FileName.Replace("\", "").Replace(vbTab, "").Replace(vbNewLine, "").Replace("/", "").Replace("|", "").Replace("*", "").Replace(Chr(&H22), "").Replace(Chr(&H9), "").Replace(Chr(&HD), "").Replace(Chr(&HA), "").Replace(Chr(&HB), "").Replace(Chr(&HE), "")
+                        ' Removes path separators, pipe, asterisk, quote, colon, question mark, angle
+                        ' brackets and several control characters so the card's name can be used as
+                        ' a file name.
+                        FileName = FileName.Replace(":", "").Replace("?", "").Replace("<", "").Replace(">", "").Replace("\", "").Replace(vbTab, "").Replace(vbNewLine, "").Replace("/", "").Replace("|", "").Replace("*", "").Replace(Chr(&H22), "").Replace(Chr(&H9), "").Replace(Chr(&HD), "").Replace(Chr(&HA), "").Replace(Chr(&HB), "").Replace(Chr(&HE), "")
 
                         Dim FileNameFull As String = "\" & FileName & ".vcf"
 

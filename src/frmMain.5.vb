@@ -292,6 +292,8 @@ Partial Public Class frmMain
                 ' Both device contexts are released right after the copy, before either Graphics
                 ' object is used again.
                 g2.ReleaseHdc(srcDC)
+                g.Dispose()
+                g2.Dispose()
 
                 lvwView.Visible = False
 
