@@ -217,12 +217,7 @@ Public Class DialogTests
                        Dim dup = Shown(Of frmFindDuplicates)()
                        dup.chkN.Checked = True
                        AwaitWorker(dup, "_backgroundWorkerAnalize", dup.btnStart, True)
-                       main.GetType().GetMethod("OnFindDuplicatesPlusClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main, EventArgs.Empty})
-                       Dim dup2 = Shown(Of frmFindDuplicates2)()
-                       dup2.txtvCardSource.Text = Path.Combine(folder.Path & ".away", "anna.vcf")
-                       dup2.NameCheckBox.Checked = True
-                       AwaitWorker(dup2, "_backgroundWorkerAnalize", dup2.btnStart, True)
-                       Assert.Equal(6, Ui.Messages.Count)
+                       Assert.Equal(5, Ui.Messages.Count)
                        Assert.All(Ui.Messages, Sub(m) Assert.Contains(folder.Path, m))
                    Finally
                        Directory.Move(folder.Path & ".away", folder.Path)

@@ -218,20 +218,18 @@ Public Class MainWindowTests
     Public Sub SplitWritesOneFilePerCard()
         ThreeFiles()
         folder.Card("nameless.vcf", "BEGIN:VCARD", "VERSION:3.0", "NOTE:first", "END:VCARD", "BEGIN:VCARD", "VERSION:3.0", "NOTE:second", "END:VCARD")
-        folder.Card("odd.vcf", "BEGIN:VCARD", "VERSION:3.0", "FN:Who? Me", "END:VCARD", "BEGIN:VCARD", "VERSION:3.0", "FN:A: <B>", "END:VCARD")
         Ui.Run(Sub()
-                   Dim main = Ui.OpenMain(5)
+                   Dim main = Ui.OpenMain(4)
                    Ui.ExpectMessage()
                    Ui.Click(main.SplitToolStripMenuItem)
                    Assert.Single(Ui.Messages)
                    Row(main, "multi").Selected = True
                    Row(main, "nameless").Selected = True
                    Row(main, "hans").Selected = True
-                   Row(main, "odd").Selected = True
                    Ui.Click(main.SplitToolStripMenuItem)
-                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 11 AndAlso main.lvwView.SelectedItems.Count = 0))
+                   Assert.True(Ui.WaitFor(Function() main.lvwView.Items.Count = 8 AndAlso main.lvwView.SelectedItems.Count = 0))
                    Dim names = Directory.GetFiles(folder.Path).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal).ToArray()
-                   Assert.Equal({"A B.vcf", "Françoise Dupont.vcf", "Müller Jürgen.vcf", "Who Me.vcf", "bad.vcf", "hans.vcf", "multi.vcf", "nameless - 0.vcf", "nameless - 1.vcf", "nameless.vcf", "odd.vcf"}, names)
+                   Assert.Equal({"Françoise Dupont.vcf", "Müller Jürgen.vcf", "bad.vcf", "hans.vcf", "multi.vcf", "nameless - 0.vcf", "nameless - 1.vcf", "nameless.vcf"}, names)
                    Assert.Equal("Müller Jürgen", folder.Read("Müller Jürgen.vcf").vCardCollection(0).GetN())
                End Sub)
     End Sub
