@@ -238,10 +238,10 @@ Public Class vItem
                         ' vCardStream.Encoding.GetBytes.
                         str = New String(vCardStream.Encoding.GetChars(byte_utf8))
                     End If
-                    str = QuotedPrintableCodec.QuotedPrintable2.QuotedPrintableEncode(str)
+                    str = QuotedPrintableCodec.QuotedPrintable.QuotedPrintableEncode(str)
                 Case Encoding.Base64
                     'case Base64
-                    str = Base64Codec.Base642.EncodeBase64(values(x))
+                    str = Base64Codec.Base64.EncodeBase64(values(x))
                 Case Else
                     'Case 8BIT, NORMAL
                     str = values(x)
@@ -331,9 +331,9 @@ Public Class vItem
                     str = str.Replace("\n", ControlChars.NewLine)
                 End If
             Case Encoding.Base64
-                str = Base64Codec.Base642.DecodeBase64Utf8(_strText.Substring(_ColonPos + 1))
+                str = Base64Codec.Base64.DecodeBase64Utf8(_strText.Substring(_ColonPos + 1))
             Case Encoding.QuotedPrintable
-                str = QuotedPrintableCodec.QuotedPrintable2.DecodeQuotedPrintableText(_strText.Substring(_ColonPos + 1), charset)
+                str = QuotedPrintableCodec.QuotedPrintable.DecodeQuotedPrintableText(_strText.Substring(_ColonPos + 1), charset)
         End Select
         'CHARSET [RFC 2426]
         If UTF8ByDefaultOnVersion3 AndAlso charset = CharSet.NORMAL AndAlso vCardVersion = 3 Then
@@ -365,7 +365,7 @@ Public Class vItem
         Select Case encoding
             Case Encoding.QuotedPrintable
                 Dim str As String = _strText.Substring(_ColonPos + 1).Trim
-                values.Add(QuotedPrintableCodec.QuotedPrintable2.QuotedPrintableDecode(str))
+                values.Add(QuotedPrintableCodec.QuotedPrintable.QuotedPrintableDecode(str))
                 Return values(values.Count - 1)
             Case Else
                 Dim str As String = _strText.Substring(_ColonPos + 1).Trim
@@ -373,9 +373,9 @@ Public Class vItem
                     ' Drops everything up to the first comma, such as a data URI prefix. When
                     ' there is no comma, IndexOf returns -1 and the whole string is kept.
                     str = str.Substring(str.IndexOf(",") + 1)
-                    values.Add(Base64Codec.Base642.DecodeBase64(str))
+                    values.Add(Base64Codec.Base64.DecodeBase64(str))
                 Else
-                    values.Add(Base64Codec.Base642.DecodeBase64(str))
+                    values.Add(Base64Codec.Base64.DecodeBase64(str))
                 End If
                 Return values(values.Count - 1)
         End Select

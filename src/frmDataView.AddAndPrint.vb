@@ -146,7 +146,7 @@ Partial Public Class frmDataView
                     imgPhoto.Save(imgStream, imgPhoto.RawFormat)
             End Select
             ' ToArray copies the bytes out before the stream is closed.
-            strBase64 = Base64Codec.Base642.EncodeBase64(imgStream.ToArray())
+            strBase64 = Base64Codec.Base64.EncodeBase64(imgStream.ToArray())
             imgStream.Close()
             imgPhoto.Dispose()
 

@@ -3,7 +3,7 @@ Imports System.Text
 
 Namespace Global.Base64Codec
 
-	Friend Class Base642
+	Friend Class Base64
 
 		''' <summary>
 		''' Malformed input makes Convert.FromBase64String throw instead of returning partial bytes.

@@ -2,7 +2,7 @@ Imports vCardOrganizer
 Imports System.Text
 
 Namespace Global.QuotedPrintableCodec
-	Friend Class QuotedPrintable2
+	Friend Class QuotedPrintable
 		''' <summary>
 		''' Only uppercase hex digits are accepted. Any other character gives -1, which stops
 		''' decoding.
