@@ -4,7 +4,7 @@
 Friend Module StringTable
     Public Const vbTo As String = " of "
     Public Const ptLANG As String = " ("
-    Public Const patc02 As String = ")"
+    Public Const ptLANGEnd As String = ")"
     Public Const vbFamilyname As String = "Family name"
     Public Const vbGivenname As String = "Given name"
     Public Const vbAddional As String = "Additional names"

@@ -47,8 +47,8 @@ Public Class TextBoxPlusWithProps
 #End Region
 
 #Region "Properties"
-    Private EnumNameFoNispoProp As Type = Nothing
-    Private EnumNameFoNisppoProp As Type = Nothing
+    Private CheckEnumType As Type = Nothing
+    Private RadioEnumType As Type = Nothing
 #End Region
 
     Public Sub New(vItem As vItem)
@@ -188,15 +188,13 @@ Public Class TextBoxPlusWithProps
     Private Sub mnuSubType_Click(sender As Object, e As EventArgs)
         If TypeOf sender Is MenuItemPlus Then
             Dim mnuI As MenuItemPlus = DirectCast(sender, MenuItemPlus)
-            ' EnumNameFoNispoProp holds the enum type of the check-box group and
-            ' EnumNameFoNisppoProp that of the radio group, as stored by AddSubTypeItems.
-            Dim EnumT As Type = EnumNameFoNispoProp
+            Dim EnumT As Type = CheckEnumType
             ' Clicking a radio item that is already checked does nothing. A radio group changes
             ' only by picking another item.
             If mnuI.RadioCheck AndAlso mnuI.Checked Then Return
             Dim MyvItem As vItem = DirectCast(Tag, vItem)
             If mnuI.RadioCheck Then
-                EnumT = EnumNameFoNisppoProp
+                EnumT = RadioEnumType
                 ' At most one radio item is expected to be checked. The first checked one on the
                 ' top level of the menu is unchecked and its value removed from props before the
                 ' new one is set.
@@ -491,9 +489,9 @@ Public Class TextBoxPlusWithProps
     ''' </summary>
     Private Function AddSubTypeItems(enumType As Type, props As ArrayList, isReadOnly As Boolean, Optional radio As Boolean = False) As Boolean
         If radio Then
-            EnumNameFoNisppoProp = enumType
+            RadioEnumType = enumType
         Else
-            EnumNameFoNispoProp = enumType
+            CheckEnumType = enumType
         End If
         For Each f As String In [Enum].GetNames(enumType)
             Dim mnuI As New MenuItemPlus

@@ -6,7 +6,7 @@ Partial Public Class frmDataView
 
 #Region "Insert Menu"
 
-    Private Sub HandleVersion4ModifiedClick(sender As Object, e As EventArgs) Handles mnuTEL.Click
+    Private Sub AddTelClick(sender As Object, e As EventArgs) Handles mnuTEL.Click
 
         ' Ctrl selects the alternative telephone field only on version 4 cards; other versions
         ' always get the default field.
@@ -18,7 +18,7 @@ Partial Public Class frmDataView
 
     End Sub
 
-    Private Sub HandleVersion4Click(sender As Object, e As EventArgs) Handles mnuEMAIL.Click
+    Private Sub AddEmailClick(sender As Object, e As EventArgs) Handles mnuEMAIL.Click
 
         ' Version 4 cards ignore Ctrl and always get the default e-mail field; the Ctrl
         ' alternative applies only to other versions.
@@ -32,26 +32,26 @@ Partial Public Class frmDataView
 
     End Sub
 
-    Private Sub OnFirstNoticeClick(sender As Object, e As EventArgs) Handles mnuTITLE.Click
+    Private Sub AddTitleClick(sender As Object, e As EventArgs) Handles mnuTITLE.Click
 
         AddField(Resources2.StringLookup.GetString(11662), vCardDAL.Encoding.Normal)
 
     End Sub
 
-    Private Sub OnSimpleNoticeClick(sender As Object, e As EventArgs) Handles mnuORG.Click
+    Private Sub AddOrgClick(sender As Object, e As EventArgs) Handles mnuORG.Click
 
         AddField(Resources2.StringLookup.GetString(11678), vCardDAL.Encoding.Normal)
 
     End Sub
 
-    Private Sub OnAltNoticeClick(sender As Object, e As EventArgs) Handles mnuROLE.Click
+    Private Sub AddRoleClick(sender As Object, e As EventArgs) Handles mnuROLE.Click
 
         AddField(Resources2.StringLookup.GetString(11690), vCardDAL.Encoding.Normal)
 
     End Sub
 
 #Disable Warning IDE0060 ' Remove unused parameter
-    Private Sub OnDefaultNoticeClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuNOTE.Click
+    Private Sub AddNoteClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuNOTE.Click
 #Enable Warning IDE0060 ' Remove unused parameter
 
         AddField(Resources2.StringLookup.GetString(11704), vCardDAL.Encoding.Normal)
@@ -59,7 +59,7 @@ Partial Public Class frmDataView
     End Sub
 
 #Disable Warning IDE0060 ' Remove unused parameter
-    Private Sub WarnIfBirthdayMissing(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuBDAY.Click
+    Private Sub AddBirthdayClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuBDAY.Click
 #Enable Warning IDE0060 ' Remove unused parameter
 
         Dim vC As vCardDAL.vCard = vCardStream.vCardCollection(vCardIndex)
@@ -80,13 +80,13 @@ Partial Public Class frmDataView
     End Sub
 
 #Disable Warning IDE0060 ' Remove unused parameter
-    Private Sub OnSecondNoticeClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuURL.Click
+    Private Sub AddUrlClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuURL.Click
 #Enable Warning IDE0060 ' Remove unused parameter
         AddField(Resources2.StringLookup.GetString(11732), vCardDAL.Encoding.Normal)
     End Sub
 
 #Disable Warning IDE0060 ' Remove unused parameter
-    Private Sub PromptCustomUpperCase(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCUSTOM.Click
+    Private Sub AddCustomClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCUSTOM.Click
 #Enable Warning IDE0060 ' Remove unused parameter
         ' Cancelling the prompt also returns an empty string, so a cancel and a blank entry are
         ' treated the same. The default is the last tag that was used.

@@ -393,7 +393,7 @@ Partial Public Class frmDataView
         Me.Close()
     End Sub
 
-    Private Sub PrintMenuClick(sender As Object, e As EventArgs) Handles mnuPrintPreview.Click
+    Private Sub PrintPreviewMenuClick(sender As Object, e As EventArgs) Handles mnuPrintPreview.Click
         ShowPrintPreview()
     End Sub
 
@@ -409,7 +409,7 @@ Partial Public Class frmDataView
         End If
     End Sub
 
-    Private Sub PrintPreviewClick(sender As Object, e As EventArgs) Handles mnuPrint.Click
+    Private Sub PrintMenuClick(sender As Object, e As EventArgs) Handles mnuPrint.Click
         PrintCards()
     End Sub
 
@@ -481,15 +481,15 @@ Partial Public Class frmDataView
         End Try
     End Sub
 
-    Private Sub AddFirstFieldClick(sender As Object, e As EventArgs) Handles mnuADR.Click
+    Private Sub AddAdrClick(sender As Object, e As EventArgs) Handles mnuADR.Click
         AddField(StringLookup.GetString((1309625488 + -779774881) Xor 529845253), vCardDAL.Encoding.Normal)
     End Sub
 
-    Private Sub AddSecondFieldClick(sender As Object, e As EventArgs) Handles mnuLABEL.Click
+    Private Sub AddLabelClick(sender As Object, e As EventArgs) Handles mnuLABEL.Click
         AddField(StringLookup.GetString(1962206349 Xor 1962199439), vCardDAL.Encoding.Normal)
     End Sub
 
-    Private Sub AddThirdFieldClick(sender As Object, e As EventArgs) Handles mnuNICKNAME.Click
+    Private Sub AddNicknameClick(sender As Object, e As EventArgs) Handles mnuNICKNAME.Click
         AddField(StringLookup.GetString((1099704865 - -924598624) Xor 2024294035), vCardDAL.Encoding.Normal)
     End Sub
 

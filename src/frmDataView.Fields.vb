@@ -179,7 +179,7 @@ Partial Public Class frmDataView
             End If
 
             If vItem.Language IsNot Nothing Then
-                langcode = StringTable.ptLANG + vItem.Language.Name + StringTable.patc02
+                langcode = StringTable.ptLANG + vItem.Language.Name + StringTable.ptLANGEnd
             Else
                 langcode = String.Empty
             End If
@@ -480,9 +480,9 @@ Partial Public Class frmDataView
         End If
     End Sub
 
-    Private Sub OnMoveItem(ByVal a As vCardDAL.vItem, ByVal b As vCardDAL.MoveDirection)
+    Private Sub OnMoveItem(ByVal item As vCardDAL.vItem, ByVal direction As vCardDAL.MoveDirection)
         ' The move applies to the card currently shown.
-        vCardStream.vCardCollection.Item(vCardIndex).vitems.Move(a, b)
+        vCardStream.vCardCollection.Item(vCardIndex).vitems.Move(item, direction)
 
         ' Rebuild first, then update REV, then mark dirty. In the reverse order CreateFields would
         ' reset _isDirty to False.
@@ -492,9 +492,9 @@ Partial Public Class frmDataView
 
     End Sub
 
-    Private Sub OnEraseItem(ByVal sender As Object, ByVal p As vCardDAL.vItem)
+    Private Sub OnEraseItem(ByVal sender As Object, ByVal item As vCardDAL.vItem)
 
-        vCardStream.vCardCollection.Item(vCardIndex).vitems.Remove(p)
+        vCardStream.vCardCollection.Item(vCardIndex).vitems.Remove(item)
 
         CreateFields()
         UpdateREV()
@@ -524,12 +524,12 @@ Partial Public Class frmDataView
 
     End Sub
 
-    Private Sub OnMenuItemClicked(sender As Object, e As EventArgs) Handles mnuGoToFirst.Click
+    Private Sub FirstMenuClick(sender As Object, e As EventArgs) Handles mnuGoToFirst.Click
 
         GoToFirst()
     End Sub
 
-    Private Sub OnToolbarItemClicked(sender As Object, e As EventArgs) Handles ToolStripButtonFirst.Click
+    Private Sub FirstButtonClick(sender As Object, e As EventArgs) Handles ToolStripButtonFirst.Click
         GoToFirst()
     End Sub
 

@@ -266,7 +266,7 @@ Partial Public Class frmDataView
         Dim searchProperty As vCardDAL.vItem = Nothing
 
         If Not activeCtrl Is Nothing Then
-            If (Control.ModifierKeys And 131072) = 131072 Then
+            If (Control.ModifierKeys And Keys.Control) = Keys.Control Then
                 searchProperty = DirectCast(activeCtrl.Tag, vCardDAL.vItem)
                 If Not searchProperty Is Nothing Then
                     For i As Integer = 0 To actVCard.vitems.Count - 1
@@ -282,7 +282,7 @@ Partial Public Class frmDataView
         End If
 
         Dim searchComplete As Boolean = False
-        Dim SearchCardIndex As Object = IIf((Control.ModifierKeys And 131072) = 131072, vCardIndex, 0)
+        Dim SearchCardIndex As Object = IIf((Control.ModifierKeys And Keys.Control) = Keys.Control, vCardIndex, 0)
         While SearchCardIndex < vCardStream.vCardCollection.Count
             actVCard = vCardStream.vCardCollection(CInt(SearchCardIndex))
             While searchPropertyIndex < actVCard.vitems.Count

@@ -635,7 +635,7 @@ Partial Class frmMain
         'LargeImageList
         '
         GetLargeImageList().ColorDepth = System.Windows.Forms.ColorDepth.Depth8Bit
-        GetLargeImageList().ImageStream = CType(resources.GetObject("wGUlEoeTgl.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        GetLargeImageList().ImageStream = CType(resources.GetObject("LargeImageList.ImageStream"), System.Windows.Forms.ImageListStreamer)
         GetLargeImageList().TransparentColor = System.Drawing.Color.Transparent
         GetLargeImageList().Images.SetKeyName(0, "")
         GetLargeImageList().Images.SetKeyName(1, "")
@@ -645,7 +645,7 @@ Partial Class frmMain
         'SmallImageList
         '
         GetSmallImageList().ColorDepth = System.Windows.Forms.ColorDepth.Depth8Bit
-        GetSmallImageList().ImageStream = CType(resources.GetObject("cph1tt4IKi.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        GetSmallImageList().ImageStream = CType(resources.GetObject("SmallImageList.ImageStream"), System.Windows.Forms.ImageListStreamer)
         GetSmallImageList().TransparentColor = System.Drawing.Color.Transparent
         GetSmallImageList().Images.SetKeyName(0, "")
         GetSmallImageList().Images.SetKeyName(1, "")

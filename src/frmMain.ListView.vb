@@ -156,15 +156,15 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub OnEditMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripNew.Click
+    Private Sub OnNewButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripNew.Click
         OnEditNewTemplateClick(sender, Nothing)
     End Sub
 
-    Private Sub OnRemoveClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripBrowse.Click
+    Private Sub OnBrowseButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripBrowse.Click
         OnOpenWorkFolderClick(sender, Nothing)
     End Sub
 
-    Private Sub OnRefreshClick2(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripRefresh.Click
+    Private Sub OnRefreshButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripRefresh.Click
         RefreshData()
     End Sub
 
@@ -180,12 +180,12 @@ Partial Public Class frmMain
     Private Sub OnFindKeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles txtFilter.KeyPress
         ' Enter applies the filter, and marking the key handled stops it reaching the text box.
         If CStr(e.KeyChar) = vbCr Then
-            OnRefreshKeyPressed(sender, Nothing)
+            OnFilterButtonClick(sender, Nothing)
             e.Handled = True
         End If
     End Sub
 
-    Private Sub OnRefreshKeyPressed(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripFilter.Click
+    Private Sub OnFilterButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripFilter.Click
 
         RefreshData()
 
@@ -247,7 +247,7 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub OnListActivated(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click
+    Private Sub OnOpenClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click
         ViewSelectedCard(lvwView, New System.EventArgs)
     End Sub
 

@@ -25,8 +25,8 @@ Partial Public Class frmMain
 
 #Region "Menu handlers"
 
-#Region "Edit Menu"
-    Private Sub OnRefreshClick(sender As Object, e As EventArgs) Handles FindAVCardToolStripMenuItem.Click
+#Region "Tools Menu"
+    Private Sub OnFindCardClick(sender As Object, e As EventArgs) Handles FindAVCardToolStripMenuItem.Click
         ShowFindDialog()
     End Sub
 
@@ -148,7 +148,7 @@ Partial Public Class frmMain
 #End Region
 
 #Region "Edit menu"
-    Private Sub OnShowFilterClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyToolStripMenuItem.Click, ToolStripMenuItem8.Click
+    Private Sub OnCopyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyToolStripMenuItem.Click, ToolStripMenuItem8.Click
         CopySelectedToClipboard(True)
     End Sub
 
@@ -180,7 +180,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub OnExportSelectedClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MergeToolStripMenuItem1.Click, ToolStripMenuItem11.Click
+    Private Sub OnMergeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MergeToolStripMenuItem1.Click, ToolStripMenuItem11.Click
         ' Merging needs at least two selected cards.
         If lvwView.SelectedItems.Count < 2 Then
             MessageBox(LoadResString(231), LoadResString(230), MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -218,7 +218,7 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub OnStartBackgroundClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SplitToolStripMenuItem.Click, ToolStripMenuItem12.Click
+    Private Sub OnSplitClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SplitToolStripMenuItem.Click, ToolStripMenuItem12.Click
         If lvwView.SelectedItems.Count = 0 Then
             MessageBox(LoadResString(220), LoadResString(221), MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
@@ -236,12 +236,12 @@ Partial Public Class frmMain
 
 #Region "Worker routine to allow progress bar to show progress"
 
-    Private Sub ShowProgress(ByVal a As Integer)
+    Private Sub ShowProgress(ByVal maximum As Integer)
         ToolStripProgressBar.Visible = True
         ' Step 1 with Maximum set to the item count makes each step one item, e.g. 40 cards fill
         ' the bar in 40 steps.
         ToolStripProgressBar.ProgressBar.Step = 1
-        ToolStripProgressBar.ProgressBar.Maximum = a
+        ToolStripProgressBar.ProgressBar.Maximum = maximum
         ToolStripProgressBar.ProgressBar.Value = 0
     End Sub
 
