@@ -22,16 +22,16 @@ Public Class frmAddPhonePref
     ''' <summary>
     ''' Hides instead of closing, so the form and its settings can be shown again.
     ''' </summary>
-    Private Sub frmStringEdit_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
+    Private Sub frmAddPhonePref_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
         'Cancel closing; a modal close already keeps the form, and cancelling it would leave the owner disabled
         e.Cancel = Not Modal
         'Hide the form instead
         Me.Hide()
     End Sub
 
-#Region " deduplify "
+#Region " Add or remove prefixes "
 
-    Private Sub deduplifyWorkerThread(ByVal tbw As BackgroundWorker, ByVal e As DoWorkEventArgs)
+    Private Sub ChangePrefixes(ByVal tbw As BackgroundWorker, ByVal e As DoWorkEventArgs)
 
         Dim directory As New DirectoryInfo(Options.workFolder.FullName)
         Dim files As FileInfo() = directory.GetFiles("*.vcf")
@@ -116,8 +116,8 @@ Public Class frmAddPhonePref
         End If
     End Sub
 
-#Region "Country Radio Buttons"
-    Private Sub rdoCountry_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdoRem.CheckedChanged
+#Region "Radio Buttons"
+    Private Sub rdoRem_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdoRem.CheckedChanged
         txtNoPrefix.Enabled = Not rdoRem.Checked
         Label1.Enabled = txtNoPrefix.Enabled
     End Sub
@@ -127,7 +127,7 @@ Public Class frmAddPhonePref
         ' DoWork runs on the worker thread, so this goes through Invoke.
         EnableDisableControls(False)
         'Do the job in a separate thread.
-        deduplifyWorkerThread(backgroundWorker, e)
+        ChangePrefixes(backgroundWorker, e)
     End Sub
 
     Private Sub backgroundWorker_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles backgroundWorker.ProgressChanged
@@ -138,7 +138,7 @@ Public Class frmAddPhonePref
         EnableDisableControls(True)
         ' Enabling every control also re-enables txtNoPrefix, so this puts back its disabled state
         ' while remove mode is chosen.
-        rdoCountry_CheckedChanged(Me, Nothing)
+        rdoRem_CheckedChanged(Me, Nothing)
         If e.Error IsNot Nothing Then MessageBox(e.Error.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 

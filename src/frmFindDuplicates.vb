@@ -372,7 +372,7 @@ Public Class frmFindDuplicates
         End If
     End Sub
 
-    Private Sub btnStartPersonalize(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnMerge.Click
+    Private Sub btnMerge_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnMerge.Click
         If lvwView.Items.Count > 0 Then
             If MessageBox("", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                 ' The registration check runs only after the user confirms the merge.
