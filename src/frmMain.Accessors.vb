@@ -7,7 +7,7 @@ Partial Public Class frmMain
 
 #Region "Menu Controls"
 
-    Friend Function GetFindDuplicatesPlusForm() As frmFindDuplicates2
+    Friend Function GetFindDuplicatesPlusForm() As frmFindDuplicatesPlus
         Return frmFindDuplicatesPlus
     End Function
 

@@ -389,7 +389,7 @@ Partial Public Class frmMain
         Me.frmImagePreview = New frmImagePreview()
 
         frmFindDuplicates = New frmFindDuplicates(Me)
-        frmFindDuplicatesPlus = New frmFindDuplicates2(Me)
+        frmFindDuplicatesPlus = New frmFindDuplicatesPlus(Me)
         Me.frmAddFormattedName = New frmAddFormattedName(Me)
         Me.frmAddPhonePref = New frmAddPhonePref(Me)
         Me.frmRenameFormattedName = New frmRenameFormattedName(Me)

@@ -14,7 +14,7 @@ Partial Public Class frmMain
     Private WithEvents frmFind As frmFind
     Private WithEvents frmImagePreview As frmImagePreview
     Private WithEvents frmFindDuplicates As frmFindDuplicates
-    Private WithEvents frmFindDuplicatesPlus As frmFindDuplicates2
+    Private WithEvents frmFindDuplicatesPlus As frmFindDuplicatesPlus
     Private WithEvents frmAddFormattedName As frmAddFormattedName
     Private WithEvents frmAddPhonePref As frmAddPhonePref
 

@@ -104,7 +104,7 @@ Public Class DialogTests
             Ui.Run(Sub()
                        Dim main = Ui.OpenMain(4)
                        main.GetType().GetMethod("OnFindDuplicatesPlusClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main, EventArgs.Empty})
-                       Dim dup = Shown(Of frmFindDuplicates2)()
+                       Dim dup = Shown(Of frmFindDuplicatesPlus)()
                        Assert.Same(main.GetFindDuplicatesPlusForm(), dup)
                        Assert.Equal(folder.Path, dup.txtWorkingFolder.Text)
                        Ui.ExpectFile(Path.Combine(folder.Path, "anna.vcf"))

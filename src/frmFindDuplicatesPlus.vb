@@ -1,6 +1,6 @@
 Imports vCardOrganizer.vCardDAL
 
-Partial Public Class frmFindDuplicates2
+Partial Public Class frmFindDuplicatesPlus
 
     Private mainWindow As frmMain
 #Region "Getchache"

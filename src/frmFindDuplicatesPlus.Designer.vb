@@ -1,4 +1,4 @@
-Partial Class frmFindDuplicates2
+Partial Class frmFindDuplicatesPlus
     Inherits System.Windows.Forms.Form
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -11,7 +11,7 @@ Partial Class frmFindDuplicates2
     Private components As System.ComponentModel.IContainer
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmFindDuplicates2))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmFindDuplicatesPlus))
         Me.lblIntro = New System.Windows.Forms.Label()
         Me.NameCheckBox = New System.Windows.Forms.CheckBox()
         Me.chkAddress = New System.Windows.Forms.CheckBox()
@@ -213,7 +213,7 @@ Partial Class frmFindDuplicates2
         Me.lblNumberMatches.TabIndex = 15
         Me.lblNumberMatches.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
-        'frmFindDuplicates2
+        'frmFindDuplicatesPlus
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(449, 495)
@@ -236,7 +236,7 @@ Partial Class frmFindDuplicates2
         Me.Controls.Add(Me.picView)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MinimumSize = New System.Drawing.Size(378, 349)
-        Me.Name = "frmFindDuplicates2"
+        Me.Name = "frmFindDuplicatesPlus"
         Me.Text = "Find equal contact"
         CType(Me.picView, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
