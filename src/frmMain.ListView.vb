@@ -394,7 +394,7 @@ Partial Public Class frmMain
         Me.frmAddPhonePref = New frmAddPhonePref(Me)
         Me.frmRenameFormattedName = New frmRenameFormattedName(Me)
         frmFlatField = New frmFlatField(Me)
-        _filterHighlightColor = System.Drawing.Color.FromArgb(CInt(255), CInt(255), CInt(91))
+        _filterHighlightColor = System.Drawing.Color.FromArgb(255, 255, 91)
 
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()
